@@ -406,15 +406,15 @@ Partial Public Class WoodstockBatchRuns
         'Get list of all the Model and its scenarios
         For Each modelPath In Directory.GetFiles(Tools.ppModelDir, "*.*", SearchOption.AllDirectories)
             ' Every .pri file at any depth under the model folder becomes a model row.
-            If Path.GetExtension(modelPath).ToLower = ".pri" Then laWKPriPath.Add(modelPath)
+            If IO.Path.GetExtension(modelPath).ToLower = ".pri" Then laWKPriPath.Add(modelPath)
         Next
 
         liRow = 0
         For i = laWKPriPath.Count - 1 To 0 Step -1
 
             Dim lsModelPriPath As String = laWKPriPath.Item(i)
-            Dim lsModelDir As String = Path.GetDirectoryName(lsModelPriPath)
-            Dim lsModelName As String = Path.GetFileNameWithoutExtension(lsModelPriPath)
+            Dim lsModelDir As String = IO.Path.GetDirectoryName(lsModelPriPath)
+            Dim lsModelName As String = IO.Path.GetFileNameWithoutExtension(lsModelPriPath)
 
             'Add each Row to the dgv
             dgv.Rows.Add(New Object() {liRow.ToString.Trim.PadLeft(4, " "), True,
@@ -428,7 +428,7 @@ Partial Public Class WoodstockBatchRuns
             'Check for availability of Scenario Folder
             If Directory.Exists(lsModelDir & "\scenarios") = True Then
                 For Each lsScenPath In Directory.GetDirectories(lsModelDir & "\scenarios", "*", SearchOption.TopDirectoryOnly)
-                    Dim lsScenItem As String = Path.GetFileName(lsScenPath)
+                    Dim lsScenItem As String = IO.Path.GetFileName(lsScenPath)
 
                     'Add each Rows to the DGV
                     dgv.Rows.Add(New Object() {liRow.ToString.Trim.PadLeft(4, " "), True,
@@ -539,7 +539,7 @@ Partial Public Class WoodstockBatchRuns
                 ' contains this one, such as "xmodel.mps" for model "model", is deleted too. A
                 ' file that matches several items is only deleted once, because File.Delete on a
                 ' file that is already gone does not throw.
-                If Path.GetFileName(lsFile).ToLower.Contains(Item) Then File.Delete(lsFile)
+                If IO.Path.GetFileName(lsFile).ToLower.Contains(Item) Then File.Delete(lsFile)
             Next
         Next
 

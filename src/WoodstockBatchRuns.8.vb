@@ -23,7 +23,7 @@ Partial Public Class WoodstockBatchRuns
             ' matches any prefix of a reserved word, so a column named "dat" becomes "dat1".
             Dim lReserved1 As String = ",char,numeric,date,logical"
             '   The line below deletes the DBF if it exists, and then recreates it
-            dbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetDirectoryName(DbfName) & ";Extended Properties=DBASE III;")
+            dbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & IO.Path.GetDirectoryName(DbfName) & ";Extended Properties=DBASE III;")
             dbConn.Open()
             ' Jet's dBASE CREATE TABLE needs the file to be absent, so a fresh (non-append) export
             ' deletes any existing file first.
@@ -93,7 +93,7 @@ Partial Public Class WoodstockBatchRuns
                 Next
                 ' The table name is the file name with its extension, in the folder given as Data
                 ' Source.
-                dbCmd = New OleDbCommand("Create Table " & Path.GetFileName(DbfName) & " (" & dbV & ")", dbConn)
+                dbCmd = New OleDbCommand("Create Table " & IO.Path.GetFileName(DbfName) & " (" & dbV & ")", dbConn)
                 dbCmd.ExecuteNonQuery()
             End If
 
@@ -115,7 +115,7 @@ Partial Public Class WoodstockBatchRuns
                     dbVin += IIf(dc = 0, "", ",") + dbV1
                 Next
                 '   Insert the data into the dbf file (database/table)
-                dbCmd = New OleDbCommand("Insert Into " & Path.GetFileName(DbfName) & " Values (" & dbVin & ")", dbConn)
+                dbCmd = New OleDbCommand("Insert Into " & IO.Path.GetFileName(DbfName) & " Values (" & dbVin & ")", dbConn)
                 dbCmd.ExecuteNonQuery()
             Next
             '   Close the database
@@ -148,11 +148,11 @@ Partial Public Class WoodstockBatchRuns
         '   This function reads a Dbf file into a datatable
         Dim dbConn As New OleDbConnection
         Try
-            dbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetDirectoryName(iDbfPath) & ";Extended Properties=DBASE III;")
+            dbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & IO.Path.GetDirectoryName(iDbfPath) & ";Extended Properties=DBASE III;")
             dbConn.Open()
             ' The table is named by the file name without its extension, relative to the folder
             ' used as Data Source.
-            Dim sqlST As String = "SELECT * FROM " & Path.GetFileNameWithoutExtension(iDbfPath)
+            Dim sqlST As String = "SELECT * FROM " & IO.Path.GetFileNameWithoutExtension(iDbfPath)
             If iLowerRecno > 0 And iUpperRecno > 0 Then
                 sqlST &= " WHERE BETWEEN(Recno()," & iLowerRecno.ToString.Trim & "," & iUpperRecno.ToString.Trim & ")"
             End If
