@@ -325,8 +325,8 @@ Public Class Tools
                 Next itm
             Next file
 
-            If ckCleanScenarioOption.Checked = True And System.IO.Directory.Exists(pModelDir & "\scenarios") Then
-                For Each file In System.IO.Directory.GetFiles(pModelDir & "\scenarios", "*.*", SearchOption.AllDirectories)
+            If ckCleanScenarioOption.Checked = True And System.IO.Directory.Exists(pModelDir & "\Scenarios") Then
+                For Each file In System.IO.Directory.GetFiles(pModelDir & "\Scenarios", "*.*", SearchOption.AllDirectories)
                     For Each itm In iExt
                         If System.IO.Path.GetExtension(file).ToLower.Contains(itm) And iException.Contains("|" & System.IO.Path.GetFileName(file).ToLower & "|") = False Then
                             If Not lFilterDate OrElse ((System.IO.File.GetLastWriteTime(file) > dtFilterStart.Value) And (System.IO.File.GetLastWriteTime(file) < dtFilterEnd.Value)) Then
@@ -373,8 +373,8 @@ Public Class Tools
                 Next itm
             Next file
 
-            If ckCleanScenarioOption.Checked = True And System.IO.Directory.Exists(pModelDir & "\scenarios") Then
-                For Each file In System.IO.Directory.GetFiles(pModelDir & "\scenarios", "*.*", SearchOption.AllDirectories)
+            If ckCleanScenarioOption.Checked = True And System.IO.Directory.Exists(pModelDir & "\Scenarios") Then
+                For Each file In System.IO.Directory.GetFiles(pModelDir & "\Scenarios", "*.*", SearchOption.AllDirectories)
                     For Each itm In iName
                         If System.IO.Path.GetFileName(file).ToLower.Contains(itm.ToLower) And iException.Contains("|" & System.IO.Path.GetFileName(file).ToLower & "|") = False Then
                             If Not lFilterDate OrElse ((System.IO.File.GetLastWriteTime(file) > dtFilterStart.Value) And (System.IO.File.GetLastWriteTime(file) < dtFilterEnd.Value)) Then
@@ -538,7 +538,7 @@ Public Class Tools
                           MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Yes Then
                 ' Nested scenarios folders may already be gone with their parent by the time they
                 ' are reached. sDelDir skips missing paths.
-                For Each drn As String In System.IO.Directory.GetDirectories(pModelDir, "scenarios", SearchOption.AllDirectories)
+                For Each drn As String In System.IO.Directory.GetDirectories(pModelDir, "Scenarios", SearchOption.AllDirectories)
                     sDelDir(drn)
                 Next
             End If
@@ -546,7 +546,7 @@ Public Class Tools
             If pMsg.Show("Are you sure you want to delete all scenarios!!!!" & vbCrLf & vbCrLf & _
                          "They Will Be Permantly Delete", "Confirm Scenario Delete!!!!", _
                           MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Yes Then
-                sDelDir(pModelDir & "\scenarios")
+                sDelDir(pModelDir & "\Scenarios")
             End If
         End If
     End Sub

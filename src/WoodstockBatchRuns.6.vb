@@ -205,9 +205,9 @@ Partial Public Class WoodstockBatchRuns
                 ' With a scenario the path becomes "<path>\scenarios\<scen>\<model>._wscsv", and
                 ' without one "<path>\<model>.wscsv". The "." and "_" join to form "._" before the
                 ' suffix.
-                lsWsCSVPath = lsPath & "\" & IIf(lsScenario = "", "", "scenarios\" & lsScenario & "\") & lsModel & "." & IIf(lsScenario = "", "", "_") & lsWsSuffix
+                lsWsCSVPath = lsPath & "\" & IIf(lsScenario = "", "", "Scenarios\" & lsScenario & "\") & lsModel & "." & IIf(lsScenario = "", "", "_") & lsWsSuffix
             Else
-                lsWsCSVPath = lsPath & "\" & IIf(lsScenario = "", "", "scenarios\" & lsScenario & "\") & pOutputFileName & "." & IIf(lsScenario = "", "", "_") & "csv"
+                lsWsCSVPath = lsPath & "\" & IIf(lsScenario = "", "", "Scenarios\" & lsScenario & "\") & pOutputFileName & "." & IIf(lsScenario = "", "", "_") & "csv"
             End If
 
             ' Clearing all the Outputs from the Rows
@@ -426,8 +426,8 @@ Partial Public Class WoodstockBatchRuns
             liRow += 1
 
             'Check for availability of Scenario Folder
-            If Directory.Exists(lsModelDir & "\scenarios") = True Then
-                For Each lsScenPath In Directory.GetDirectories(lsModelDir & "\scenarios", "*", SearchOption.TopDirectoryOnly)
+            If Directory.Exists(lsModelDir & "\Scenarios") = True Then
+                For Each lsScenPath In Directory.GetDirectories(lsModelDir & "\Scenarios", "*", SearchOption.TopDirectoryOnly)
                     Dim lsScenItem As String = IO.Path.GetFileName(lsScenPath)
 
                     'Add each Rows to the DGV

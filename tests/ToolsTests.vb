@@ -1,0 +1,265 @@
+Imports GarreDex
+
+''' <summary>The main window's jobs (J1-J17), each through the Tools form as the program creates it.</summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class ToolsTests
+
+    Private pDir As String
+    Private pTools As Tools
+
+    <SetUp>
+    Public Sub SetUp()
+        pDir = Path.Combine(Path.GetTempPath, "gdx_" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(pDir & "/Scenarios/s1")
+        File.WriteAllText(pDir & "/red.pri", "*LANDSCAPE [C:\Data\models\common\red.lan" & vbCrLf & "*AREAS red.are" & vbCrLf)
+        File.WriteAllText(pDir & "/red.con", "  base C:\Data\models\common" & vbCrLf)
+        Directory.SetCurrentDirectory(pDir)
+    End Sub
+
+    <TearDown>
+    Public Sub TearDown()
+        If pTools IsNot Nothing Then pTools.ppLockedBySubForm = False : pTools.Close() : pTools.Dispose() : pTools = Nothing
+        Directory.SetCurrentDirectory(Path.GetTempPath)
+        Directory.Delete(pDir, True)
+    End Sub
+
+    ''' <summary>Starts the main window in the current folder, as My.Application does.</summary>
+    Private Function fStart(ParamArray answers() As String) As Tools
+        Using New DialogAnswers(answers)
+            pTools = GarreDex.My.MyProject.Forms.Tools
+            pTools.Show()
+            Application.DoEvents()
+        End Using
+        Return pTools
+    End Function
+
+    Private Sub sWrite(ByVal name As String, Optional ByVal text As String = "x")
+        File.WriteAllText(Path.Combine(pDir, name), text)
+    End Sub
+
+    <Test>
+    Public Sub J1_StartsOnTheModelFolder()
+        Dim f = fStart()
+        Assert.AreEqual("red", f.tbCurrentModelName.Text)
+        Assert.AreEqual("C:\Data\", f.lbBaseDirOld.Text)
+        Assert.AreEqual(pDir, f.tbModelDir.Text)
+        Assert.AreEqual("Woodstock Model [ red.pri ]", f.Text)
+    End Sub
+
+    <Test>
+    Public Sub J4_RemoveLogFiles()
+        sWrite("red.log") : sWrite("red._log") : sWrite("red.out")
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.bnCleanLog.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("2 Files Deleted."))
+        End Using
+        Assert.IsTrue(File.Exists(pDir & "/red.out"))
+        Assert.IsFalse(File.Exists(pDir & "/red.log"))
+    End Sub
+
+    <Test>
+    Public Sub J2_RenameModel()
+        Directory.CreateDirectory(pDir & "/red.aa")
+        Dim f = fStart()
+        f.tbNewModelName.Text = "blue"
+        f.bnModelRename.PerformClick()
+        Assert.IsTrue(File.Exists(pDir & "/blue.pri"))
+        Assert.IsTrue(Directory.Exists(pDir & "/blue.aa"))
+        Assert.IsTrue(File.Exists(pDir & "/red.con"), "core model files keep their names")
+        Assert.AreEqual("blue", f.tbCurrentModelName.Text)
+        Assert.AreEqual("Woodstock Model [ blue.pri ]", f.Text)
+    End Sub
+
+    <Test>
+    Public Sub J3_UpdateBaseDirectory()
+        Dim f = fStart()
+        f.tbBaseDirNew.Text = "D:\New\"
+        Using d As New DialogAnswers
+            f.bnBaseDirUpdate.PerformClick()
+            Assert.That(d.Seen(0), Does.Contain("Replaced 1 occurances in 1 files."))
+        End Using
+        Assert.That(File.ReadAllText(pDir & "/red.pri"), Does.StartWith("*LANDSCAPE [D:\New\models\common\red.lan"))
+        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("base D:\New\models\common"))
+        Assert.AreEqual("D:\New\", f.lbBaseDirOld.Text)
+    End Sub
+
+    <Test>
+    Public Sub J4_RemoveTempMpsXxReportLogCfgFiles()
+        For Each n In {"red.mps", "red.sol", "red.xx1", "red._xx", "rep.csv", "red.dbf", "red.log", "red._log", "red.cfg", "red.out"}
+            sWrite(n)
+        Next
+        Directory.CreateDirectory(pDir & "/temp/compiled")
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.bnCleanMps.PerformClick()
+            f.bnCleanWkxx.PerformClick()
+            f.bnCleanReports.PerformClick()
+            f.bnCleanLog.PerformClick()
+            f.bnCleanCfg.PerformClick()
+            Assert.AreEqual({"3", "2", "1", "2", "1"}, d.Seen.Select(Function(s) s.Split("|")(1).Split(" ")(0)).ToArray)
+        End Using
+        Assert.AreEqual({"red.con", "red.out", "red.pri"}, Directory.GetFiles(pDir).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray)
+        Assert.IsFalse(Directory.Exists(pDir & "/temp"))
+    End Sub
+
+    <Test>
+    Public Sub J5_RemoveCompiledModelDirectory()
+        Directory.CreateDirectory(pDir & "/temp/compiled/x")
+        Dim f = fStart()
+        f.bnCleanCompiled.PerformClick()
+        Assert.IsFalse(Directory.Exists(pDir & "/temp/compiled"))
+        Assert.IsTrue(Directory.Exists(pDir & "/temp"))
+    End Sub
+
+    <Test>
+    Public Sub J6_RemoveScenarioDirectoryAsksFirst()
+        Dim f = fStart()
+        Using New DialogAnswers("No")
+            f.bnCleanScenarios.PerformClick()
+        End Using
+        Assert.IsTrue(Directory.Exists(pDir & "/Scenarios/s1"))
+        Using New DialogAnswers("Yes")
+            f.bnCleanScenarios.PerformClick()
+        End Using
+        Assert.IsFalse(Directory.Exists(pDir & "/Scenarios"))
+    End Sub
+
+    <Test>
+    Public Sub J7_RemoveAll()
+        For Each n In {"red.mps", "red.xx", "rep.csv", "red.log", "red.cfg"}
+            sWrite(n)
+        Next
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.bnCleanAll.PerformClick()
+            Assert.AreEqual(6, d.Seen.Count, "five results and the scenario question")
+        End Using
+        Assert.AreEqual(2, Directory.GetFiles(pDir).Length)
+        Assert.IsFalse(Directory.Exists(pDir & "/Scenarios"))
+    End Sub
+
+    <Test>
+    Public Sub J8_RemoveSpecificFiles()
+        sWrite("notes_old.txt") : sWrite("keep.txt")
+        Dim f = fStart()
+        Using d As New DialogAnswers("=_OLD")
+            f.bnCleanUserSpecified.PerformClick()
+            Assert.That(d.Seen(1), Does.Contain("1 Files Deleted."))
+        End Using
+        Assert.IsFalse(File.Exists(pDir & "/notes_old.txt"))
+        Assert.IsTrue(File.Exists(pDir & "/keep.txt"))
+    End Sub
+
+    <Test>
+    Public Sub J9_GlobalFileReplaceForTheToolExe()
+        sWrite("GarreDex.exe", "new")
+        File.WriteAllText(pDir & "/Scenarios/s1/__GarreDex.exe", "old")
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tsmiGlobalFileReplaceForFileManagerToolexe.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("2 File Replacement(s) Made."))
+        End Using
+        Assert.AreEqual("new", File.ReadAllText(pDir & "/Scenarios/s1/__GarreDex.exe"))
+    End Sub
+
+    <Test>
+    Public Sub J10_FindReplaceTextWithinWkFiles()
+        File.WriteAllText(pDir & "/Scenarios/s1/red._con", "a common b")
+        Dim f = fStart()
+        Using d As New DialogAnswers("=*.*con", "=common", "=shared\n", "Yes")
+            f.tsmiFindReplaceTextWithinWKFiles.PerformClick()
+            Assert.That(d.Seen.Last, Does.Contain("Replaced 2 occurances in 2 files."))
+        End Using
+        Assert.AreEqual("a shared" & vbLf & " b", File.ReadAllText(pDir & "/Scenarios/s1/red._con"))
+        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("models\shared" & vbLf))
+    End Sub
+
+    <Test>
+    Public Sub J11_GlobalWkModelFileReplace()
+        Directory.CreateDirectory(pDir & "/lib")
+        File.WriteAllText(pDir & "/lib/red.yld", "new")
+        sWrite("red.yld", "old")
+        File.WriteAllText(pDir & "/Scenarios/s1/RED.YLD", "old")
+        Dim f = fStart()
+        Using d As New DialogAnswers("=" & pDir & "/lib/red.yld")
+            f.tsmiGlobalWkModelFileReplace.PerformClick()
+            Assert.That(d.Seen.Last, Does.Contain("2 File Replacement(s) Made."))
+        End Using
+        Assert.AreEqual("new", File.ReadAllText(pDir & "/red.yld"))
+        Assert.AreEqual("new", File.ReadAllText(pDir & "/Scenarios/s1/RED.YLD"))
+    End Sub
+
+    <Test>
+    Public Sub J12_GlobalFileCopyToModelDirectory()
+        Directory.CreateDirectory(pDir & "/lib")
+        File.WriteAllText(pDir & "/lib/extra.lan", "lan")
+        Dim f = fStart()
+        Using d As New DialogAnswers("=" & pDir & "/lib/extra.lan")
+            f.tsmiGlobalFileCopyToModelDirectoryToolStripMenuItem.PerformClick()
+            Assert.That(d.Seen.Last, Does.Contain("1 File Replacement(s) Made."))
+        End Using
+        Assert.AreEqual("lan", File.ReadAllText(pDir & "/extra.lan"))
+    End Sub
+
+    <Test>
+    Public Sub J14_SeqFileCommentOutSmallAreas()
+        sWrite("red.seq", fSeq(" 0.000001 x", " 5.5 x"))
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tsmiSeqRemoveSmallAreas.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("1 Seq File Lines Having Area < 0.00001ha Commented Out" & vbLf & "(area = 2.0000 ha)"))
+        End Using
+        Dim lines = File.ReadAllLines(pDir & "/red.seq")
+        Assert.AreEqual(1, lines.Count(Function(l) l.StartsWith(";la;") AndAlso l.Contains("0.000001")))
+        Assert.IsTrue(File.Exists(pDir & "/red.bkseq"))
+    End Sub
+
+    <Test>
+    Public Sub J15_SeqFileCommentOutDeathActions()
+        sWrite("red.seq", fSeq(" 5 _DEATH x", " 5 CC x"))
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tsmiSeqRemoveDeathActions.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("1 Seq File Lines Commented out"))
+        End Using
+        Assert.AreEqual(1, File.ReadAllLines(pDir & "/red.seq").Count(Function(l) l.StartsWith(";la;") AndAlso l.Contains("_DEATH")))
+    End Sub
+
+    <Test>
+    Public Sub J16_ScenariosRemoveHeaderComments()
+        File.WriteAllLines(pDir & "/Scenarios/s1/red._opt", {"; Scenario: s1", "; Saved on 2020", "*OBJECTIVE"})
+        File.WriteAllLines(pDir & "/Scenarios/s1/red._are", {"*A x"})
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tsmiScenRemAllHdrComments.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("Scanned 2 Scenario files"))
+        End Using
+        Assert.AreEqual({"*OBJECTIVE"}, File.ReadAllLines(pDir & "/Scenarios/s1/red._opt"))
+    End Sub
+
+    <Test>
+    Public Sub J17_FixLineEndingsInWkFiles()
+        sWrite("red.are", "a" & vbLf & "b" & vbLf)
+        sWrite("red.txt", "a" & vbLf)
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tmsiFixLineEndingsInWkFiles.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("1 Of the files had Line Endings Fixed"))
+        End Using
+        Assert.AreEqual("a" & vbCrLf & "b" & vbCrLf, File.ReadAllText(pDir & "/red.are"))
+        Assert.AreEqual("a" & vbLf, File.ReadAllText(pDir & "/red.txt"))
+    End Sub
+
+    ''' <summary>A schedule: a line before the section, then one area record per tail (the area is field 16).</summary>
+    Private Shared Function fSeq(ParamArray tails() As String) As String
+        Dim lines As New List(Of String) From {"; header", " 0 1 2 3 4 5 6 7 8 9 10 11 12 13 14 15 0.0", ";* Schedule begins"}
+        For Each t In tails
+            lines.Add("a b c d e f g h i j k l m 2.0 o p" & t)
+        Next
+        lines.Add(";* Strata created but unharvested")
+        lines.Add("a b c d e f g h i j k l m 2.0 o p 0.0")
+        Return String.Join(vbCrLf, lines) & vbCrLf
+    End Function
+
+End Class
