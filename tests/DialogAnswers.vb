@@ -1,16 +1,18 @@
 ''' <summary>
 ''' Answers the modal dialogs (diMessageBox, MsgBox, InputBox) a job opens, in order: an answer is the
-''' text of the button to press, or "=text" to type text into the dialog's box and press OK. Past the
+''' text of the button to press, "=text" to type text into the dialog's box and press OK, or an
+''' Action(Of Form) that fills the dialog in and closes it itself. Past the
 ''' last answer, OK (or Yes) is pressed. Each dialog's text is kept in Seen.
 ''' </summary>
 Public Class DialogAnswers
     Implements IDisposable
 
-    Private ReadOnly pAnswers As New Queue(Of String)
+    Private ReadOnly pAnswers As New Queue(Of Object)
+    Private pActing As Form
     Public ReadOnly Seen As New List(Of String)
     Private WithEvents pTimer As New Timer With {.Interval = 50}
 
-    Public Sub New(ParamArray answers() As String)
+    Public Sub New(ParamArray answers() As Object)
         For Each a In answers
             pAnswers.Enqueue(a)
         Next
@@ -23,12 +25,20 @@ Public Class DialogAnswers
 
     Private Sub pTimer_Tick(sender As Object, e As EventArgs) Handles pTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not f.Modal OrElse Not f.Visible Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse f Is pActing Then Continue For
             Dim all = fControls(f).ToList
             ' Mono's MessageBox draws its text itself, from a private field.
             Dim boxText = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Seen.Add(f.Text & "|" & If(boxText IsNot Nothing, boxText.GetValue(f) & "|", "") & String.Join("|", all.Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBox).Select(Function(c) c.Text)))
-            Dim answer As String = If(pAnswers.Count > 0, pAnswers.Dequeue, "OK")
+            Dim answer As Object = If(pAnswers.Count > 0, pAnswers.Dequeue, "OK")
+            If TypeOf answer Is Action(Of Form) Then
+                pActing = f
+                f.BeginInvoke(Sub()
+                                  DirectCast(answer, Action(Of Form))(f)
+                                  pActing = Nothing
+                              End Sub)
+                Continue For
+            End If
             If answer.StartsWith("=") Then
                 all.OfType(Of TextBox).First.Text = answer.Substring(1)
                 answer = "OK"

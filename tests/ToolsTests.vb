@@ -9,7 +9,8 @@ Public Class ToolsTests
 
     <SetUp>
     Public Sub SetUp()
-        pDir = Path.Combine(Path.GetTempPath, "gdx_" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        ' The folder name holds no digits: the ecodistrict job selects files by the number anywhere in their path.
+        pDir = Path.Combine(Path.GetTempPath, "gdx_" & New String(Guid.NewGuid.ToString("N").Take(8).Select(Function(c) ChrW(AscW("g"c) + Convert.ToInt32(c.ToString, 16))).ToArray))
         Directory.CreateDirectory(pDir & "/Scenarios/s1")
         File.WriteAllText(pDir & "/red.pri", "*LANDSCAPE [C:\Data\models\common\red.lan" & vbCrLf & "*AREAS red.are" & vbCrLf)
         File.WriteAllText(pDir & "/red.con", "  base C:\Data\models\common" & vbCrLf)
@@ -18,7 +19,11 @@ Public Class ToolsTests
 
     <TearDown>
     Public Sub TearDown()
-        If pTools IsNot Nothing Then pTools.ppLockedBySubForm = False : pTools.Close() : pTools.Dispose() : pTools = Nothing
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+            f.Close()
+            f.Dispose()
+        Next
+        pTools = Nothing
         Directory.SetCurrentDirectory(Path.GetTempPath)
         Directory.Delete(pDir, True)
     End Sub
@@ -261,5 +266,79 @@ Public Class ToolsTests
         lines.Add("a b c d e f g h i j k l m 2.0 o p 0.0")
         Return String.Join(vbCrLf, lines) & vbCrLf
     End Function
+
+    <Test>
+    Public Sub J13_MakeEcodistrictSubModel()
+        sWrite("red.run", " *GRAPHICS ON" & vbCrLf & " *COMPRESSTIME 1" & vbCrLf)
+        sWrite("red.are", String.Join(vbCrLf, {"; areas", "*A ED5 a b c d e f g h i j k l m OLD 10.0 ;AAUnit=BS60BF30RM10....120045060", "*A ED6 a b c d e f g h i j k l m OLD 10.0 ;AAUnit=X", "", "; end"}))
+        sWrite("red.con", "  opEDs ED3 ED5 ED7" & vbCrLf)
+        sWrite("red.lan", String.Join(vbCrLf, {"*THEME {15} stand adjusted", " ;", " ;", " ;", "  X  _INDEX(sp1=00)"}))
+        sWrite("red.yld", "  y _DLL(_VARIANT) #CLFMDLL getyld,a,b)" & vbCrLf)
+        sWrite("red.seq", "; schedule" & vbCrLf)
+        sWrite("red.opt", "*OBJECTIVE" & vbCrLf)
+        Dim spatial As String = pDir & "/Spatial/shapefiles_2017v1_ecod"
+        For Each d In {spatial, pDir & "/Spatial/base", pDir & "/Spatial/supp"}
+            Directory.CreateDirectory(d)
+        Next
+        For Each n In {"ecod5.shp", "ecod6.shp", "_ed_tool.prg"}
+            File.WriteAllText(spatial & "/" & n, n)
+        Next
+        Dim f = fStart()
+        Dim ed As String = pDir & "/_Ecodistrict/ED5/"
+        Using d As New DialogAnswers("=5")
+            DirectCast(f.tsddbFind.DropDownItems("tsmiMakeEcodistrictSubModel"), ToolStripMenuItem).PerformClick()
+            Assert.That(d.Seen(1), Does.Contain("RunFail["), "the fixed Woodstock path cannot run here")
+            Assert.That(d.Seen(2), Does.Contain("Unable to find VFP prg\exe file"))
+            Assert.That(d.Seen(3), Does.Contain("Finished Successfully"))
+        End Using
+        Assert.That(File.ReadAllText(ed & "red.pri"), Does.StartWith("; Ecodistrict 5 Sub-Model"))
+        Dim are = File.ReadAllText(ed & "red.are")
+        Assert.That(are, Does.Contain("*A ED5 a b c d e f g h i j k l m BS60BF30RM10xxxx120045060 10.0"))
+        Assert.That(are, Does.Not.Contain("ED6"))
+        Assert.AreEqual("  opEDs ED5", File.ReadAllLines(ed & "red.con")(0))
+        Assert.That(File.ReadAllText(ed & "red.run"), Does.Contain(" ;*COMPRESSTIME").And.Contain("*GRAPHICS OFF"))
+        Assert.That(File.ReadAllText(ed & "red.lan"), Does.Contain("BS60BF30RM10xxxx120045060   _INDEX(sp1=02,sp1p=60, sp2=04,sp2p=30, sp3=09,sp3p=10, sp4=00,sp4p=00,   swvol=120,hwvol=045,  age=060)"))
+        Assert.That(File.ReadAllText(ed & "red.yld"), Does.Contain("getyldstandadj,a,b,sp1,sp1p,sp2,sp2p,sp3,sp3p,sp4,sp4p,swvol,hwvol,age)"))
+        Assert.AreEqual({";Empty Seq File"}, File.ReadAllLines(ed & "red.seq"))
+        Assert.AreEqual({"_ed_tool.prg", "ecod5.shp"}, Directory.GetFiles(ed & "Spatial").Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray)
+        Assert.IsTrue(Directory.Exists(ed & "Spatial/base"))
+        Assert.IsTrue(File.Exists(ed & "Scenarios/i000_OrigRegionResult/red._opt"))
+        Assert.IsTrue(File.Exists(ed & "Scenarios/j000_NoStandAdjYields/red._are"))
+        Assert.IsTrue(File.Exists(ed & "red_preEcod.opt"))
+        Assert.IsTrue(File.Exists(ed & "red.cfg"))
+    End Sub
+
+    <Test>
+    Public Sub B10_CopyReportFilesOfCheckedRunsToACommonDirectory()
+        sWrite("Condition.csv", "base")
+        File.WriteAllText(pDir & "/Scenarios/s1/Condition.csv", "s1")
+        File.WriteAllText(pDir & "/Scenarios/s1/red._wscsv", "out")
+        sUseWoodstockAt(pDir & "/wk/wk32.exe")
+        Dim f = fStart()
+        f.tsbBatch.PerformClick()
+        Dim batch = Application.OpenForms.OfType(Of WoodstockBatchRuns).Single
+        Dim common As String = pDir & "/common"
+        Dim fill As Action(Of Form) = Sub(dlg)
+                                          Dim copier = DirectCast(dlg, diCopyWkRpt2CommonDir)
+                                          copier.tbDir.Text = common
+                                          copier.clbFiles.SetItemChecked(copier.clbFiles.Items.IndexOf("Condition.csv"), True)
+                                          copier.clbFiles.SetItemChecked(copier.clbFiles.Items.IndexOf("red._wscsv"), True)
+                                          copier.bnCopy.PerformClick()
+                                      End Sub
+        Using d As New DialogAnswers(fill)
+            batch.tsCopyWkScenarioResultsToCommonDir.PerformClick()
+            Assert.That(d.Seen.Last, Does.Contain("3 Report File(s) Copied"))
+        End Using
+        Assert.AreEqual("base", File.ReadAllText(common & "/red_Condition.csv"))
+        Assert.AreEqual("s1", File.ReadAllText(common & "/red_s1_Condition.csv"))
+        Assert.AreEqual("out", File.ReadAllText(common & "/red_s1_red._wscsv"))
+    End Sub
+
+    ''' <summary>Saves the Woodstock path the way the batch window's prompt does.</summary>
+    Private Shared Sub sUseWoodstockAt(ByVal wk32 As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(wk32))
+        File.WriteAllText(wk32, "")
+        File.WriteAllText(Path.GetTempPath & "GarreDex.wkpath", "WKPath|" & wk32)
+    End Sub
 
 End Class
