@@ -341,4 +341,115 @@ Public Class ToolsTests
         File.WriteAllText(Path.GetTempPath & "GarreDex.wkpath", "WKPath|" & wk32)
     End Sub
 
+    <Test>
+    Public Sub J1_CleanUpModeWhenTheFolderHoldsNoPri()
+        File.Delete(pDir & "/red.pri")
+        Directory.CreateDirectory(pDir & "/sub")
+        sWrite("sub/Blue.pri") : sWrite("sub/a.log") : sWrite("Scenarios/s1/b._log")
+        Dim f = fStart()
+        Assert.AreEqual("No Woodstock Model - Directory Clean-up Mode", f.Text)
+        Assert.AreEqual("blue", f.tbNoName.Text)
+        Using d As New DialogAnswers
+            f.bnCleanLog.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("2 Files Deleted."), "the whole tree is cleaned")
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub J1_WarnsWhenNoModelIsFoundAnywhere()
+        File.Delete(pDir & "/red.pri")
+        Using d As New DialogAnswers
+            fStart()
+            Assert.That(d.Seen.Single, Does.Contain("No Woodstock Model Files Found (.pri)"))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Cleanup_IncludeScenariosReachesScenarioFolders()
+        sWrite("red.log") : sWrite("Scenarios/s1/red._log")
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.bnCleanLog.PerformClick()
+            Assert.IsTrue(File.Exists(pDir & "/Scenarios/s1/red._log"))
+            f.ckCleanScenarioOption.Checked = True
+            Assert.IsFalse(f.bnCleanScenarios.Enabled, "scenario folders can't be removed while their files are cleaned")
+            sWrite("red.log")
+            f.bnCleanLog.PerformClick()
+            Assert.That(d.Seen(1), Does.Contain("2 Files Deleted."))
+        End Using
+        Assert.IsFalse(File.Exists(pDir & "/Scenarios/s1/red._log"))
+    End Sub
+
+    <Test>
+    Public Sub Cleanup_FilterByDateKeepsFilesOutsideTheRange()
+        sWrite("old.log") : sWrite("new.log")
+        File.SetLastWriteTime(pDir & "/old.log", New Date(2001, 1, 1))
+        Dim f = fStart()
+        f.ckFilterDate.Checked = True
+        DirectCast(f.Controls.Find("dtFilterStart", True).Single, DateTimePicker).Value = New Date(2010, 1, 1)
+        f.dtFilterEnd.Value = Now.AddDays(1)
+        Using New DialogAnswers
+            f.bnCleanLog.PerformClick()
+        End Using
+        Assert.IsTrue(File.Exists(pDir & "/old.log"))
+        Assert.IsFalse(File.Exists(pDir & "/new.log"))
+    End Sub
+
+    <Test>
+    Public Sub Cleanup_ReportsMatchExtensionsByPartAndKeepTheModelDbf()
+        For Each n In {"red.dbf", "rep.dbf", "red.wscsv", "red.xls2", "red.opt"}
+            sWrite(n)
+        Next
+        Dim f = fStart()
+        Using New DialogAnswers
+            f.bnCleanReports.PerformClick()
+        End Using
+        Assert.AreEqual({"red.con", "red.dbf", "red.opt", "red.pri"}, Directory.GetFiles(pDir).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray)
+    End Sub
+
+    <Test>
+    Public Sub SeqSmallAreas_NoneFoundLeavesTheFileWithoutBackup()
+        Dim seq As String = fSeq(" 5.5 x")
+        sWrite("red.seq", seq)
+        Dim f = fStart()
+        Using d As New DialogAnswers
+            f.tsmiSeqRemoveSmallAreas.PerformClick()
+            Assert.That(d.Seen.Single, Does.Contain("File Left Unchanged as No Areas < 0.00001ha Found"))
+        End Using
+        Assert.AreEqual(seq, File.ReadAllText(pDir & "/red.seq"))
+        Assert.IsFalse(File.Exists(pDir & "/red.bkseq"))
+    End Sub
+
+    <Test>
+    Public Sub AreFile_DeleteLinesContainingAsksAndKeepsABackup()
+        sWrite("red.are", String.Join(vbCrLf, {"*A ED5 1", "*A ED6 2", "*A ED7 3"}))
+        Using d As New DialogAnswers("No")
+            WoodstockFileTools.fWkFileDeleteLinesContaining(pDir & "/red.are", "ed6|ED7")
+            Assert.That(d.Seen(0), Does.Contain("This will Delete 2 Lines from"))
+        End Using
+        Assert.AreEqual(3, File.ReadAllLines(pDir & "/red.are").Length)
+        Using New DialogAnswers("Yes")
+            WoodstockFileTools.fWkFileDeleteLinesContaining(pDir & "/red.are", "ed6|ED7")
+        End Using
+        Dim lines = File.ReadAllLines(pDir & "/red.are")
+        Assert.AreEqual({"*A ED5 1"}, lines.Where(Function(l) l.StartsWith("*A")).ToArray)
+        Assert.AreEqual(3, File.ReadAllLines(pDir & "/redbk.are").Length)
+    End Sub
+
+    <Test>
+    Public Sub Ecodistrict_FiltersPrescriptionsAndMaps()
+        sWrite("red.run", "")
+        sWrite("red.opt", "")
+        sWrite("red.rgm", String.Join(vbCrLf, {"*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "; rx 2", "*PRESCRIPTION P2", " _ED ED6", " b", "", "", "*END"}))
+        sWrite("red.maps", String.Join(vbCrLf, {"*SHAPEFILELOCATION C:\shp", " L .\spatial\base\elc_ecod_line.shp"}))
+        Dim f = fStart()
+        Using New DialogAnswers("=5")
+            DirectCast(f.tsddbFind.DropDownItems("tsmiMakeEcodistrictSubModel"), ToolStripMenuItem).PerformClick()
+        End Using
+        Dim ed As String = pDir & "/_Ecodistrict/ED5/"
+        Assert.AreEqual({";" & New String("-"c, 50), ";ECOD Change: removed any rx not in ED5", ";" & New String("-"c, 50),
+                         "*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "*END"}, File.ReadAllLines(ed & "red.rgm"))
+        Assert.AreEqual({"*SHAPEFILELOCATION .\spatial\", " L .\spatial\base\elc_ecod\elc_ecod5_line.shp"}, File.ReadAllLines(ed & "red.maps"))
+    End Sub
+
 End Class
