@@ -589,7 +589,7 @@ Public Class Tools
 
     Private Sub tsbOpenDirInExplorer_Click(sender As System.Object, e As System.EventArgs) Handles tsbOpenDirInExplorer.Click
         Dim Info As New ProcessStartInfo("explorer.exe")
-        Info.WorkingDirectory = """" + ppModelDir + """"
+        Info.WorkingDirectory = ppModelDir
         Info.Arguments = """" + ppModelDir + """"
         Dim Program As New Process
         Program.StartInfo = Info

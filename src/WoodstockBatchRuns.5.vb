@@ -630,7 +630,13 @@ Partial Public Class WoodstockBatchRuns
                     sMsg = "RunFail[" & ex.Message & "]"       'US1080205
                 End Try
 
-
+                If ckWkEnableGraphicSectionLooping.Checked And Not bReportFailure Then
+                    Dim exGraphicSections As Exception = lfRunMultipleGraphicSection(iModelDir, iModelName, iScenarioName, oProc, oProcInfo)
+                    If exGraphicSections IsNot Nothing Then
+                        bReportFailure = True
+                        sMsg = "RunFail[" & exGraphicSections.Message & "]"
+                    End If
+                End If
             End If
         End If
 
@@ -678,8 +684,8 @@ Partial Public Class WoodstockBatchRuns
 
 
         If "MainFormStatusUpdate".Length > 0 Then 'mainformstatusupdate
-            'populate grid
-            dgv.Rows(iRowIdx).Cells("status").Value = "Completed....|" & dgv.Rows(iRowIdx).Cells("status").Value.ToString.Split("|")(1)
+            'populate grid (a row that ends before the timer's first tick still reads "Waiting....", with no "|")
+            dgv.Rows(iRowIdx).Cells("status").Value = "Completed....|" & (dgv.Rows(iRowIdx).Cells("status").Value.ToString & "|").Split("|")(1)
             dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = Color.FromArgb(140, 220, 160)
             'US136550 Tab Feature keep track of progress of scenario runs
             sLoadOutputs(New DataGridViewRow() {dgv.Rows(iRowIdx)})

@@ -1,0 +1,269 @@
+Imports GarreDex
+
+''' <summary>The Batch Runs window's jobs (J19-J21, B1-B9), on the stand-in Woodstock, Mosek and Explorer.</summary>
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class BatchRunsTests
+
+    ''' <summary>The stand-in Woodstock folder the build installs.</summary>
+    Private Shared ReadOnly StandIns As String = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../stubs/Woodstock/bin/Debug/net48"))
+
+    Private pDir As String
+    Private pWk As String
+    Private pTools As Tools
+    Private pBatch As WoodstockBatchRuns
+    Private pLogStart As Integer
+    Private Shared ReadOnly StandInLog As String = Path.GetTempPath & "GarreDex.standins.log"
+
+    ''' <summary>What the stand-ins were asked to do since the test began, waiting a little for them to start.</summary>
+    Private Function fStandIns(ByVal count As Integer) As String()
+        Dim until As Date = Now.AddSeconds(20)
+        Do
+            Dim lines = If(File.Exists(StandInLog), File.ReadAllLines(StandInLog).Skip(pLogStart).ToArray, New String() {})
+            If lines.Length >= count OrElse Now > until Then Return lines
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>Leaves only the named rows (model/scenario) checked.</summary>
+    Private Shared Sub sCheckOnly(ByVal b As WoodstockBatchRuns, ParamArray rows() As String)
+        For Each r As DataGridViewRow In b.dgv.Rows
+            r.Cells("chk").Value = rows.Contains(r.Cells("model").Value & "/" & r.Cells("scenario").Value)
+        Next
+    End Sub
+
+    <SetUp>
+    Public Sub SetUp()
+        pDir = Path.Combine(Path.GetTempPath, "gdxb_" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        sModel(pDir, "red", "s1")
+        sModel(pDir & "/blue", "blue")
+        pWk = pDir & "/wk"
+        Directory.CreateDirectory(pWk)
+        For Each f In Directory.GetFiles(StandIns)
+            File.Copy(f, pWk & "/" & Path.GetFileName(f))
+        Next
+        File.WriteAllText(Path.GetTempPath & "GarreDex.wkpath", "WKPath|" & pWk & "/wk32.exe")
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(StandIns) Then Environment.SetEnvironmentVariable("PATH", StandIns & ":" & Environment.GetEnvironmentVariable("PATH"))
+        pLogStart = If(File.Exists(StandInLog), File.ReadAllLines(StandInLog).Length, 0)
+        Directory.SetCurrentDirectory(pDir)
+    End Sub
+
+    <TearDown>
+    Public Sub TearDown()
+        Using New DialogAnswers
+            For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+                f.Close()
+                f.Dispose()
+            Next
+        End Using
+        Process.Start("pkill", "-f explorer-window.exe|wke32.exe|wke64.exe").WaitForExit()
+        Directory.SetCurrentDirectory(Path.GetTempPath)
+        Directory.Delete(pDir, True)
+    End Sub
+
+    ''' <summary>A small model: two area records, a _MAX objective held below 8 ha, two outputs.</summary>
+    Private Shared Sub sModel(ByVal dir As String, ByVal name As String, ParamArray scenarios() As String)
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "/" & name & ".pri", "*LANDSCAPE " & name & ".lan" & vbCrLf)
+        File.WriteAllText(dir & "/" & name & ".are", "*A TH1 20 10.5" & vbCrLf & "*A TH2 40 2" & vbCrLf)
+        File.WriteAllText(dir & "/" & name & ".opt", "*OBJECTIVE" & vbCrLf & " _MAX oArea 1.._LENGTH" & vbCrLf & "*CONSTRAINTS" & vbCrLf & " oArea <= 8" & vbCrLf)
+        File.WriteAllText(dir & "/" & name & ".out", "*OUTPUT oArea Total area" & vbCrLf & "*OUTPUT oVol Volume" & vbCrLf)
+        File.WriteAllText(dir & "/" & name & ".run", "*GRAPHICS ON" & vbCrLf)
+        For Each s In scenarios
+            Directory.CreateDirectory(dir & "/Scenarios/" & s)
+        Next
+    End Sub
+
+    Private Function fOpenBatch() As WoodstockBatchRuns
+        Using New DialogAnswers
+            pTools = GarreDex.My.MyProject.Forms.Tools
+            pTools.Show()
+            pTools.tsbBatch.PerformClick()
+            Application.DoEvents()
+        End Using
+        pBatch = Application.OpenForms.OfType(Of WoodstockBatchRuns).Single
+        Return pBatch
+    End Function
+
+    ''' <summary>Presses StartProcessing and waits for the batch to end.</summary>
+    Private Sub sRunBatch(ByVal b As WoodstockBatchRuns)
+        b.bnRunWk.PerformClick()
+        Dim until As Date = Now.AddMinutes(3)
+        Do While b.bnRunWk.Text <> "StartProcessing" AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Assert.AreEqual("StartProcessing", b.bnRunWk.Text, "the batch ended")
+    End Sub
+
+    Private Function fStatus(ByVal b As WoodstockBatchRuns) As String()
+        Return b.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("model").Value & "/" & r.Cells("scenario").Value & ":" & r.Cells("status").Value.ToString.Split("|")(0))).ToArray
+    End Function
+
+    <Test>
+    Public Sub B2_StartProcessingBuildsSolvesAndRunsEveryCheckedRow()
+        Dim b = fOpenBatch()
+        sRunBatch(b)
+        Assert.AreEqual({"blue/:Completed....", "red/:Completed....", "red/s1:Completed...."}, fStatus(b).OrderBy(Function(x) x).ToArray)
+        Assert.IsTrue(b.dgv.Rows.Cast(Of DataGridViewRow).All(Function(r) r.DefaultCellStyle.BackColor = Drawing.Color.FromArgb(140, 220, 160)))
+        Assert.That(File.ReadAllText(pDir & "/Scenarios/s1/red._seq"), Does.Contain("TH1 ? ? ? ? ? ? ? ? ? ? ? 20 "))
+        Assert.IsTrue(File.Exists(pDir & "/blue/blue.wscsv"))
+    End Sub
+
+    <Test>
+    Public Sub J19_OpenDirectoryShowsTheFolderInExplorer()
+        Dim b = fOpenBatch()
+        pTools.tsbOpenDirInExplorer.PerformClick()
+        Assert.That(fStandIns(1), Has.Some.EqualTo("explorer-window " & pDir))
+    End Sub
+
+    <Test>
+    Public Sub J20_BatchRunsShowsAndHidesTheBatchWindow()
+        Dim b = fOpenBatch()
+        Assert.IsTrue(b.Visible And pTools.tsbBatch.Checked)
+        pTools.tsbBatch.PerformClick()
+        Assert.IsFalse(b.Visible Or pTools.tsbBatch.Checked)
+        pTools.tsbBatch.PerformClick()
+        Assert.IsTrue(b.Visible)
+    End Sub
+
+    <Test>
+    Public Sub J21_ClosingAsksWhileTheBatchWindowHoldsTheLock()
+        Dim b = fOpenBatch()
+        Using d As New DialogAnswers("No")
+            pTools.Close()
+            Assert.That(d.Seen.Single, Does.Contain("Sub-Forms are Open"))
+        End Using
+        Assert.IsTrue(pTools.Visible)
+        b.Close()
+        Assert.IsFalse(pTools.ppLockedBySubForm)
+    End Sub
+
+    <Test>
+    Public Sub B1_OpensWithARowPerModelAndScenarioAndReadsTheIniFiles()
+        Dim b = fOpenBatch()
+        Assert.AreEqual({"blue/", "red/", "red/s1"}, b.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("model").Value & "/" & r.Cells("scenario").Value)).OrderBy(Function(x) x).ToArray)
+        Assert.AreEqual(pWk & "/wk32.exe", b.cbWkPath.Text)
+        Assert.That(b.Text, Does.EndWith("{" & pWk & "/wk32.exe}"))
+        Assert.AreEqual(StandIns & "/mosek.exe", b.tbMosekSolverPath.Text)
+        Assert.AreEqual(pWk & "\wke32.ini", b.tbWkeIniFilePath.Text)
+        Assert.AreEqual("MSK_IPAR_NUM_THREADS", b.dgvMsk.Rows(0).Cells("mParaCode").Value)
+    End Sub
+
+    <Test>
+    Public Sub B1_AsksForWoodstockWhenNoneIsSaved()
+        File.Delete(Path.GetTempPath & "GarreDex.wkpath")
+        Using d As New DialogAnswers("=" & pDir & "/missing.exe", "=" & pWk & "/wk32.exe")
+            fOpenBatch()
+            Assert.AreEqual(2, d.Seen.Count, "asked again until the file exists")
+        End Using
+        Assert.AreEqual("WKPath|" & pWk & "/wk32.exe", File.ReadAllText(Path.GetTempPath & "GarreDex.wkpath"))
+    End Sub
+
+    <Test>
+    Public Sub B2_FailedRowsShowWhyInRedOrOrangeWhenInfeasible()
+        sModel(pDir & "/empty", "empty")
+        File.WriteAllText(pDir & "/empty/empty.pri", "")
+        sModel(pDir & "/none", "none")
+        File.WriteAllText(pDir & "/none/none.are", "; no records" & vbCrLf)
+        sModel(pDir & "/over", "over")
+        File.AppendAllText(pDir & "/over/over.opt", " oMin >= 100" & vbCrLf)
+        Dim b = fOpenBatch()
+        sCheckOnly(b, "empty/", "none/", "over/")
+        sRunBatch(b)
+        Dim rows = b.dgv.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells("model").Value & "/" & r.Cells("scenario").Value))
+        Assert.That(rows("empty/").Cells("status").Value, Does.StartWith("Failed!!!!").And.EndWith("BuildFail[process Exit Code: 99]"))
+        Assert.That(rows("none/").Cells("status").Value, Does.EndWith("SolveFail[Solver Failed: MOSEK Error 1050: none.mps holds nothing to solve.]"))
+        Assert.That(rows("over/").Cells("status").Value, Does.EndWith("SolveFail[INFEASIBLE]"))
+        Assert.AreEqual(Drawing.Color.Red, rows("empty/").DefaultCellStyle.BackColor)
+        Assert.AreEqual(Drawing.Color.Red, rows("none/").DefaultCellStyle.BackColor)
+        Assert.AreEqual(Drawing.Color.Orange, rows("over/").DefaultCellStyle.BackColor)
+        Assert.That(rows("red/").Cells("status").Value, Does.StartWith("Not Started"), "unchecked rows are left alone")
+    End Sub
+
+    <Test>
+    Public Sub B2_AbortProcessingStopsABatch()
+        Dim b = fOpenBatch()
+        b.bnRunWk.PerformClick()
+        Threading.Thread.Sleep(1500)
+        Application.DoEvents()
+        Using New DialogAnswers("Yes")
+            b.bnRunWk.PerformClick()
+        End Using
+        Assert.AreEqual("StartProcessing", b.bnRunWk.Text)
+        Assert.That(b.ssMainLabel.Text, Does.StartWith("Ready...(Last Process Aborted by User"))
+        Dim logged As Integer = fStandIns(0).Length
+        Threading.Thread.Sleep(3000)
+        Assert.AreEqual(logged, fStandIns(0).Length, "no further step starts")
+    End Sub
+
+    <Test>
+    Public Sub B2_PreAndPostProcessingOfTheModelFiles()
+        File.WriteAllText(pDir & "/blue/blue.run", "*GRAPHICS  ON" & vbCrLf)
+        File.WriteAllText(pDir & "/blue/blue.con", "CLFMdll DALDEVEL64.dll ; model dll" & vbCrLf & "CLFMdll DALDEVEL64.dll" & vbCrLf)
+        File.WriteAllText(pDir & "/blue/mosek.par", "BEGIN MOSEK" & vbCrLf & "    MSK_IPAR_LOG 1" & vbCrLf & "END MOSEK" & vbCrLf)
+        Dim b = fOpenBatch()
+        sCheckOnly(b, "blue/")
+        b.ckGraphicsOff.Checked = True
+        b.dgvMsk.Rows(0).Cells("mParaVal").Value = "1"
+        sRunBatch(b)
+        Assert.AreEqual("*GRAPHICS ON" & vbCrLf, File.ReadAllText(pDir & "/blue/blue.run"), "switched off for the run and back on")
+        Assert.AreEqual({"CLFMdll DALDEVEL32.dll ; model dll", "CLFMdll DALDEVEL64.dll"}, File.ReadAllLines(pDir & "/blue/blue.con"))
+        Assert.AreEqual({"BEGIN MOSEK", "    MSK_IPAR_LOG 1", "END MOSEK"}, File.ReadAllLines(pDir & "/blue/mosek.par"), "the model's own mosek.par is restored")
+        Assert.That(File.ReadAllLines(pDir & "/blue/mosek.log"), Has.Some.EqualTo("Parameter MSK_IPAR_NUM_THREADS 1"), "the grid's parameters reach the solver")
+        Assert.AreEqual("Output,Period 1", File.ReadAllLines(pDir & "/blue/Condition.csv")(0), "Condition.csv loses its quotes")
+        Assert.IsFalse(File.Exists(pDir & "/blue/blue.mps") Or File.Exists(pDir & "/blue/blue.prt"), "Clean-up MPS Files")
+        Assert.IsFalse(File.Exists(pDir & "/blue/StartTime.txt") Or File.Exists(pDir & "/blue/StopTime.txt"), "the solve times go with them")
+    End Sub
+
+    <Test>
+    Public Sub B2_PairedScenarioOptUpdatesFromTheMinimumHarvestTargets()
+        For Each s In {"a_x", "b_x", "c_x"}
+            Directory.CreateDirectory(pDir & "/Scenarios/" & s)
+        Next
+        File.WriteAllLines(pDir & "/Scenarios/a_x/MINIMUMHARVESTLEVELSTARGETS.csv", {"""OCUTAGE"",""d"",45,50,55,0", """OMINVOL"",""d"",1234.4,0"})
+        File.WriteAllLines(pDir & "/Scenarios/b_x/red._opt", {" oCut IN(1,2,3)|OCUTAGE|*List|[CUF]|old", " oVol >= 1|OMINVOL|1|[CLFMWFMT_UpdateFlag]", "; oVol|OMINVOL|1|[CUF]"})
+        File.WriteAllLines(pDir & "/Scenarios/b_x/MINIMUMHARVESTLEVELSTARGETS.csv", {"""OSPC"",""d"",100,200,0", """OUNIT"",""d"",10,40,0"})
+        File.WriteAllLines(pDir & "/Scenarios/c_x/red._opt", {" oCut IN(9,9)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]"})
+        Dim b = fOpenBatch()
+        b.ckSolve.Checked = False
+        b.ckRun.Checked = False
+        sCheckOnly(b, "red/b_x", "red/c_x")
+        sRunBatch(b)
+        Dim bOpt = File.ReadAllLines(pDir & "/Scenarios/b_x/red._opt")
+        Assert.That(bOpt(0), Does.StartWith(" oCut IN(45,50,55)|OCUTAGE|*List|[CUF]|"))
+        Assert.That(bOpt(1), Does.StartWith(" oVol >= 001,234|OMINVOL|001,234|[CUF]|"))
+        Assert.AreEqual("; oVol|OMINVOL|1|[CUF]", bOpt(2), "commented lines are left")
+        ' ratios 2*10/100 and 2*40/200 sum to 0.6, averaged over 20 periods 0.03, so the ages become 97 and 194
+        Assert.That(File.ReadAllLines(pDir & "/Scenarios/c_x/red._opt")(0), Does.StartWith(" oCut IN(97,194)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]|").And.EndWith("|0.03"))
+    End Sub
+
+    <Test>
+    Public Sub B3_GraphicSectionLoopingRunsEachGraphicsSection()
+        Directory.CreateDirectory(pDir & "/blue/graphics_sections")
+        File.WriteAllText(pDir & "/blue/graphics_sections/g1.gra", "")
+        File.WriteAllText(pDir & "/blue/graphics_sections/g2.gra", "")
+        File.WriteAllText(pDir & "/blue/blue.pri", "*GRAPHICS blue.gra" & vbCrLf)
+        File.WriteAllText(pDir & "/blue/blue.run", "*REPORTS ON" & vbCrLf)
+        Dim b = fOpenBatch()
+        b.ckBuild.Checked = False
+        b.ckWkEnableGraphicSectionLooping.Checked = True
+        sCheckOnly(b, "blue/")
+        sRunBatch(b)
+        Assert.AreEqual(3, fStandIns(3).Count(Function(l) l.Contains("blue.pri") AndAlso l.Contains("/buildcompiled")), "the run, then one per section")
+        Assert.AreEqual("*GRAPHICS blue.gra" & vbCrLf, File.ReadAllText(pDir & "/blue/blue.pri"))
+        Assert.AreEqual("*REPORTS ON" & vbCrLf, File.ReadAllText(pDir & "/blue/blue.run"))
+        Assert.IsFalse(File.Exists(pDir & "/blue/g1.gra"))
+        Assert.That(b.dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("model").Value = "blue").Cells("status").Value, Does.StartWith("Completed"))
+    End Sub
+
+    <Test>
+    Public Sub B4_SeqEbmGoalReportIsWrittenBesideTheScenarioSchedule()
+        Dim b = fOpenBatch()
+        b.ckWkEnableSeqEbmGoalReport.Checked = True
+        sCheckOnly(b, "red/s1")
+        sRunBatch(b)
+        Assert.AreEqual({"Line,Constraint", "3,""oArea = 8"""}, File.ReadAllLines(pDir & "/Scenarios/s1/red_goals.csv"))
+    End Sub
+
+End Class
