@@ -217,7 +217,7 @@ Partial Public Class WoodstockBatchRuns
     Private Sub tsmiDgvOpenModelScenarioInExplorer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiDgvOpenModelScenarioInExplorer.Click
         If dgv.CurrentRow.Index < 0 Then Exit Sub
         Dim lPath As String = dgv.CurrentRow.Cells("path").Value.ToString.Trim & "\Scenarios\" & dgv.CurrentRow.Cells("scenario").Value.ToString.Trim
-        If IO.Directory.Exists(lPath) Then Process.Start("explorer.exe", lPath)
+        If IO.Directory.Exists(lPath) Then Process.Start("explorer.exe", """" & lPath & """")
     End Sub
 
     Private Sub tsmiDgvOpenModelWithWoodstock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiDgvOpenModelWithWoodstock.Click
@@ -428,7 +428,7 @@ Partial Public Class WoodstockBatchRuns
         Next
     End Sub
 
-    Private Sub tssbSetCountiesOnAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tssbSetAll.Click
+    Private Sub tssbSetCountiesOnAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tssbSetAll.Click, tssbSetAllOn.Click
         If gbThreadsRunning = True Then Exit Sub
         For r = 0 To dgv.Rows.Count - 1
             dgv.Rows(r).Cells("chk").Value = True

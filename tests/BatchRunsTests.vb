@@ -266,4 +266,134 @@ Public Class BatchRunsTests
         Assert.AreEqual({"Line,Constraint", "3,""oArea = 8"""}, File.ReadAllLines(pDir & "/Scenarios/s1/red_goals.csv"))
     End Sub
 
+    <Test>
+    Public Sub B5_AdvOptionsLoadMyDefaultsAndReturnToProcessing()
+        Dim b = fOpenBatch()
+        Dim fixedColumns As Integer = b.dgv.Columns.Count
+        b.bnAdvStart.PerformClick()
+        Assert.IsFalse(b.scAdvView.Panel2Collapsed)
+        b.tsmiAppOuts_LoadMyDefaults_CRNLICNPL.PerformClick()
+        Assert.AreEqual(11, b.dgvAppOuts.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Assert.AreEqual("OHAFHBYMU(CRNLICNPL)", b.dgvAppOuts.Rows(0).Cells("oName").Value)
+        b.tsmiAppOuts_LoadMyDefaults.PerformClick()
+        Assert.AreEqual("OHAFHBYMU", b.dgvAppOuts.Rows(0).Cells("oName").Value)
+        Using New DialogAnswers("Yes")
+            b.bnAdvStop.PerformClick()
+        End Using
+        Assert.IsTrue(b.scAdvView.Panel2Collapsed)
+        Assert.AreEqual(fixedColumns + 11, b.dgv.Columns.Count)
+        Assert.AreEqual("oahvvsbymuAVG(1..4)", b.dgv.Columns(fixedColumns + 1).HeaderText)
+        Assert.IsTrue(b.tsbReloadAppOuts.Visible)
+    End Sub
+
+    <Test>
+    Public Sub B5_AppendedOutputStatisticsAndReload()
+        File.WriteAllText(pDir & "/blue/blue.wscsv", """OAREA"",""Total area"",0,8,16,24,32" & vbCrLf)
+        File.WriteAllText(pDir & "/Scenarios/s1/red._wscsv", """OAREA"",""Total area"",0,1,2,3,4" & vbCrLf)
+        Dim b = fOpenBatch()
+        b.bnAdvStart.PerformClick()
+        b.dgvAppOuts.Rows.Add(True, "OAREA", "SUM", "1", "3", "1")
+        b.dgvAppOuts.Rows.Add(True, "OAREA", "FIRST", "2", "2", "0.5")
+        b.dgvAppOuts.Rows.Add(True, "OAREA", "AVG", "1", "2", "1")
+        b.dgvAppOuts.Rows.Add(True, "OAREA", "ALL[]", "0", "2", "1")
+        Using New DialogAnswers("Yes")
+            b.bnAdvStop.PerformClick()
+        End Using
+        Dim values = Function(model As String, scenario As String) b.dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("model").Value = model And r.Cells("scenario").Value = scenario) _
+                                                    .Cells.Cast(Of DataGridViewCell).Where(Function(c) c.OwningColumn.Name.StartsWith("o")).Select(Function(c) CStr(c.Value)).ToArray
+        Assert.AreEqual({"48.0", "8.0", "12.0", "0,8,16"}, values("blue", ""))
+        Assert.AreEqual({"6.0", "1.0", "1.5", "0,1,2"}, values("red", "s1"))
+        Assert.AreEqual({"", "", "", ""}, values("red", ""), "a run without outputs shows none")
+        File.WriteAllText(pDir & "/blue/blue.wscsv", """OAREA"",""Total area"",0,1,1,1,1" & vbCrLf)
+        b.tsbReloadAppOuts.PerformClick()
+        Assert.AreEqual({"3.0", "0.5", "1.0", "0,1,1"}, values("blue", ""))
+    End Sub
+
+    <Test>
+    Public Sub B6_GridTools()
+        Dim b = fOpenBatch()
+        Dim rows = b.dgv.Rows.Cast(Of DataGridViewRow).ToList
+        b.tsbnSetAllOff.PerformClick()
+        Assert.IsTrue(rows.All(Function(r) r.Cells("chk").Value = False))
+        b.tssbSetAllOn.PerformClick()
+        Assert.IsTrue(rows.All(Function(r) r.Cells("chk").Value = True), "Check All")
+        rows(0).Cells("status").Value = "Failed!!!!|x"
+        b.tsbnClearStatus.PerformClick()
+        Assert.AreEqual("Not Strated", rows(0).Cells("status").Value)
+        b.tsSelectBnAll.PerformClick()
+        Assert.AreEqual(3, b.dgv.SelectedRows.Count)
+        b.tsSelectBnClear.PerformClick()
+        Assert.AreEqual(0, b.dgv.SelectedRows.Count)
+        rows(1).Selected = True
+        b.tsSelectBnSwitch.PerformClick()
+        Assert.AreEqual({True, False, True}, rows.Select(Function(r) r.Selected).ToArray)
+        b.tsEditBnCopy.PerformClick()
+        Assert.That(Clipboard.GetText, Does.Contain("red").And.Contain("s1"))
+        rows(1).Cells("chk").Value = False
+        b.tsSelectBnShowHideUnselected.PerformClick()
+        Assert.AreEqual({True, False, True}, rows.Select(Function(r) r.Visible).ToArray)
+        b.tsSelectBnShowHideUnselected.PerformClick()
+        Assert.IsTrue(rows(1).Visible)
+        b.dgv.Sort(b.dgv.Columns("scenario"), System.ComponentModel.ListSortDirection.Descending)
+        b.tsRowsBnSortOff.PerformClick()
+        Assert.AreEqual({"   0", "   1", "   2"}, b.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("index").Value)).ToArray)
+        b.tsbnAlwaysTop.PerformClick()
+        Assert.IsTrue(b.TopMost)
+    End Sub
+
+    <Test>
+    Public Sub B7_RowMenuOnAScenarioRow()
+        File.WriteAllLines(pDir & "/Scenarios/s1/red._seq", {";* Schedule begins", "a b c d e f g h i j k l m 2.0 o p 0.000001", "a b c d e f g h i j k l m 2.0 o p 5 _DEATH 1", ";* Strata created but unharvested"})
+        File.WriteAllLines(pDir & "/Scenarios/s1/red._are", {"*A TH1 20 10.5", "*A TH2 40 2"})
+        Dim b = fOpenBatch()
+        b.dgv.CurrentCell = b.dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("scenario").Value = "s1").Cells("model")
+        b.cmsDgv.Show(b.dgv, New Drawing.Point(10, 10))
+        Assert.IsTrue(b.tsmiDgvOpenModelScenarioInExplorer.Visible)
+        b.cmsDgv.Close()
+        b.tsmiDgvOpenModelScenarioInExplorer.PerformClick()
+        b.tsmiDgvOpenModelScenarioWithWoodstock.PerformClick()
+        Dim opened = fStandIns(2)
+        Assert.That(opened, Has.Some.EqualTo("explorer-window " & pDir & "\Scenarios\s1"))
+        Assert.That(opened, Has.Some.EqualTo("wke32 " & pDir & "\red.pri /s s1"))
+        Using d As New DialogAnswers("OK", "OK", "=TH2", "Yes", "OK")
+            b.tsmiDvgSeqFireRemoveSmallAreas.PerformClick()
+            b.tsmiDvgSeqFileRemoveDeathActions.PerformClick()
+            b.tsmiDgvAreFileDeleteLinesContaining.PerformClick()
+            Assert.That(d.Seen(0), Does.Contain("1 Seq File Lines Having Area"))
+            Assert.That(d.Seen(1), Does.Contain("1 Seq File Lines Commented out"))
+            Assert.That(d.Seen(3), Does.Contain("This will Delete 1 Lines"))
+        End Using
+        Assert.AreEqual(2, File.ReadAllLines(pDir & "/Scenarios/s1/red._seq").Count(Function(l) l.StartsWith(";la;")))
+        Assert.AreEqual({"*A TH1 20 10.5"}, File.ReadAllLines(pDir & "/Scenarios/s1/red._are").Where(Function(l) l.StartsWith("*A")).ToArray)
+    End Sub
+
+    <Test>
+    Public Sub B8_WoodstockPathEnable64BitAndTheOptionBoxes()
+        Dim b = fOpenBatch()
+        b.ckWK64bitOn.Checked = True
+        Assert.That(b.Text, Does.EndWith("{" & pWk & "/wk64.exe}"))
+        Assert.AreEqual({"[General]", "pathtowoodstock=" & pWk & "/wk64.exe", "pathtowoodstock2015=" & pWk & "/wk64.exe"}, File.ReadAllLines(pWk & "/wke32.ini"))
+        b.ckWK64bitOn.Checked = False
+        Assert.AreEqual("pathtowoodstock=" & pWk & "/wk32.exe", File.ReadAllLines(pWk & "/wke32.ini")(1))
+        b.cbWkPath.Text = pDir & "/missing.exe"
+        Using d As New DialogAnswers
+            b.ValidateChildren()
+            Assert.That(d.Seen.Single, Does.Contain("Could Not be Found"))
+        End Using
+        Assert.AreEqual(pWk & "/wk32.exe", b.cbWkPath.Text)
+        Dim tolerance = b.dgvMsk.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("mParaCode").Value = "MSK_DPAR_INTPNT_TOL_PFEAS")
+        b.dgvMsk.CurrentCell = tolerance.Cells("mParaVal")
+        b.dgvMsk.BeginEdit(True)
+        b.dgvMsk.EditingControl.Text = "5"
+        Using d As New DialogAnswers
+            b.dgvMsk.CurrentCell = tolerance.Cells("mParameter")
+            Assert.That(d.Seen.Single, Does.Contain("Enter a number between 0-1"))
+        End Using
+        Assert.IsFalse(b.cbSolveTimeLimit.Enabled)
+        b.ckSolveTimeLimit.Checked = True
+        Assert.IsTrue(b.cbSolveTimeLimit.Enabled And b.cbSolveTimeLimitTermination.Enabled)
+        b.cbThreadCnt.SelectedIndex = b.cbThreadCnt.Items.Count - 1
+        Assert.AreEqual(Environment.ProcessorCount.ToString, b.cbThreadCnt.Text)
+    End Sub
+
 End Class
