@@ -101,18 +101,8 @@ Partial Public Class WoodstockBatchRuns
             ' The thread value is 90% of the cores, truncated, so 8 cores gives "7" and 16 gives
             ' "14". The parameter code depends on whether the solver path contains "2012".
             .Rows.Add(True, "Processing Threads Allocated to Mosek", IIf(_iniSettings.ppGetMosekPath.Contains("2012"), "MSK_IPAR_INTPNT_NUM_THREADS", "MSK_IPAR_NUM_THREADS"), Int(pCores * 0.9).ToString)
-            With .Rows(.Rows.Count - 1)
-                Dim para As New DataGridViewComboBoxCell
-                For i As Integer = 1 To pCores
-                    para.Items.Add(i.ToString.Trim)
-                Next
-                ' Replacing the cell with a combo cell drops its value, so the value is set again
-                ' right after the swap.
-                .Cells("mParaVal") = para
-                .Cells("mParaVal").Value = Int(pCores * 0.9).ToString
-            End With
-            ' This is the same row as the block above; here the code column is swapped for a combo
-            ' cell and its value restored.
+            ' Under Mono, replacing a cell shifts the cells after it, so the code column is swapped
+            ' before the value column, the last one.
             With .Rows(.Rows.Count - 1)
                 Dim para As New DataGridViewComboBoxCell
                 para.Items.Add("MSK_IPAR_INTPNT_NUM_THREADS")
@@ -124,6 +114,18 @@ Partial Public Class WoodstockBatchRuns
                 Else
                     .Cells("mParaCode").Value = "MSK_IPAR_NUM_THREADS"
                 End If
+            End With
+            ' This is the same row as the block above; here the value column is swapped for a combo
+            ' cell.
+            With .Rows(.Rows.Count - 1)
+                Dim para As New DataGridViewComboBoxCell
+                For i As Integer = 1 To pCores
+                    para.Items.Add(i.ToString.Trim)
+                Next
+                ' Replacing the cell with a combo cell drops its value, so the value is set again
+                ' right after the swap.
+                .Cells("mParaVal") = para
+                .Cells("mParaVal").Value = Int(pCores * 0.9).ToString
             End With
 
 

@@ -148,6 +148,8 @@ Public Class BatchRunsTests
         Assert.AreEqual(StandIns & "/mosek.exe", b.tbMosekSolverPath.Text)
         Assert.AreEqual(pWk & "\wke32.ini", b.tbWkeIniFilePath.Text)
         Assert.AreEqual("MSK_IPAR_NUM_THREADS", b.dgvMsk.Rows(0).Cells("mParaCode").Value)
+        Assert.AreEqual(Int(Environment.ProcessorCount * 0.9).ToString, b.dgvMsk.Rows(0).Cells("mParaVal").Value)
+        Assert.IsInstanceOf(Of DataGridViewComboBoxCell)(b.dgvMsk.Rows(0).Cells("mParaVal"))
     End Sub
 
     <Test>
@@ -205,12 +207,11 @@ Public Class BatchRunsTests
         Dim b = fOpenBatch()
         sCheckOnly(b, "blue/")
         b.ckGraphicsOff.Checked = True
-        b.dgvMsk.Rows(0).Cells("mParaVal").Value = "1"
         sRunBatch(b)
         Assert.AreEqual("*GRAPHICS ON" & vbCrLf, File.ReadAllText(pDir & "/blue/blue.run"), "switched off for the run and back on")
         Assert.AreEqual({"CLFMdll DALDEVEL32.dll ; model dll", "CLFMdll DALDEVEL64.dll"}, File.ReadAllLines(pDir & "/blue/blue.con"))
         Assert.AreEqual({"BEGIN MOSEK", "    MSK_IPAR_LOG 1", "END MOSEK"}, File.ReadAllLines(pDir & "/blue/mosek.par"), "the model's own mosek.par is restored")
-        Assert.That(File.ReadAllLines(pDir & "/blue/mosek.log"), Has.Some.EqualTo("Parameter MSK_IPAR_NUM_THREADS 1"), "the grid's parameters reach the solver")
+        Assert.That(File.ReadAllLines(pDir & "/blue/mosek.log"), Has.Some.EqualTo("Parameter MSK_IPAR_NUM_THREADS " & Int(Environment.ProcessorCount * 0.9)), "the grid's parameters reach the solver")
         Assert.AreEqual("Output,Period 1", File.ReadAllLines(pDir & "/blue/Condition.csv")(0), "Condition.csv loses its quotes")
         Assert.IsFalse(File.Exists(pDir & "/blue/blue.mps") Or File.Exists(pDir & "/blue/blue.prt"), "Clean-up MPS Files")
         Assert.IsFalse(File.Exists(pDir & "/blue/StartTime.txt") Or File.Exists(pDir & "/blue/StopTime.txt"), "the solve times go with them")
