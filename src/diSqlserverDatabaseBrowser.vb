@@ -47,7 +47,7 @@ Public Class diSqlserverDatabaseBrowser
         Else
             'Add Preset Servers Here
             Me.cbServers.Enabled = True
-            Me.cbServers.Items.Add("10.2.186.104")
+            Me.cbServers.Items.Add(My.Settings.SqlServerName)
             ' Selecting the preset raises cbServers_SelectedIndexChanged at once, so the database
             ' list loads without user action.
             Me.cbServers.SelectedIndex = 0

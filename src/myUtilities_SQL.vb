@@ -44,7 +44,9 @@ Public Class myUtilities_SQL
     ''' Returns Nothing on success. On failure it shows a message box and returns the exception.
     ''' </summary>
     Public Function ssSQLDropTable(ByVal iTableName As String, ByVal iConnectionString As String) As Exception
-        Dim lcnRH As New SqlConnection(iConnectionString & ";Asynchronous Processing=true;")
+        ' No "Asynchronous Processing" keyword: since .NET 4.5 the Begin methods work without it, and
+        ' Mono's SqlClient refuses it.
+        Dim lcnRH As New SqlConnection(iConnectionString)
         Dim lcmRH As New SqlCommand
         Try
             lcmRH.Connection = lcnRH
@@ -79,7 +81,7 @@ Public Class myUtilities_SQL
     Public Function ssSQLCopyTableStructure(ByVal iSourceTableName As String, ByVal iDestinationTableName As String,
                                             ByVal iConnectionString As String
                                             ) As Exception
-        Dim lcnRH As New SqlConnection(iConnectionString & ";Asynchronous Processing=true;")
+        Dim lcnRH As New SqlConnection(iConnectionString)
         Dim lcmRH As New SqlCommand
 
         ' SELECT INTO fails when the destination already exists, so it is dropped first; the

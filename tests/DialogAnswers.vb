@@ -8,7 +8,7 @@ Public Class DialogAnswers
     Implements IDisposable
 
     Private ReadOnly pAnswers As New Queue(Of Object)
-    Private pActing As Form
+    Private ReadOnly pActing As New List(Of Form)
     Public ReadOnly Seen As New List(Of String)
     Private WithEvents pTimer As New Timer With {.Interval = 50}
 
@@ -25,17 +25,17 @@ Public Class DialogAnswers
 
     Private Sub pTimer_Tick(sender As Object, e As EventArgs) Handles pTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not f.Modal OrElse Not f.Visible OrElse f Is pActing Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse pActing.Contains(f) Then Continue For
             Dim all = fControls(f).ToList
             ' Mono's MessageBox draws its text itself, from a private field.
             Dim boxText = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Seen.Add(f.Text & "|" & If(boxText IsNot Nothing, boxText.GetValue(f) & "|", "") & String.Join("|", all.Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBox).Select(Function(c) c.Text)))
             Dim answer As Object = If(pAnswers.Count > 0, pAnswers.Dequeue, "OK")
             If TypeOf answer Is Action(Of Form) Then
-                pActing = f
+                pActing.Add(f)
                 f.BeginInvoke(Sub()
                                   DirectCast(answer, Action(Of Form))(f)
-                                  pActing = Nothing
+                                  pActing.Remove(f)
                               End Sub)
                 Continue For
             End If
