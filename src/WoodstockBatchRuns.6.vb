@@ -202,7 +202,7 @@ Partial Public Class WoodstockBatchRuns
 
 
             If pOutputFileName = lsWsSuffix Then
-                ' With a scenario the path becomes "<path>\scenarios\<scen>\<model>._wscsv", and
+                ' With a scenario the path becomes "<path>\Scenarios\<scen>\<model>._wscsv", and
                 ' without one "<path>\<model>.wscsv". The "." and "_" join to form "._" before the
                 ' suffix.
                 lsWsCSVPath = lsPath & "\" & IIf(lsScenario = "", "", "Scenarios\" & lsScenario & "\") & lsModel & "." & IIf(lsScenario = "", "", "_") & lsWsSuffix
