@@ -31,7 +31,7 @@ Public Class diExportWk2Mssql
     Private Function fRunReports(ByVal iRun() As String) As List(Of String)
         Dim lsNames As New List(Of String)
         For Each lsFile In IO.Directory.GetFiles(iRun(0), "*.dbf")
-            If IO.Path.GetFileNameWithoutExtension(lsFile).ToLower <> iRun(1).ToLower Then lsNames.Add(IO.Path.GetFileName(lsFile).ToLower)
+            If IO.Path.GetFileNameWithoutExtension(lsFile).ToLower <> iRun(1).ToLower Then lsNames.Add(IO.Path.GetFileName(lsFile))
         Next
         Return lsNames
     End Function
@@ -49,15 +49,17 @@ Public Class diExportWk2Mssql
             Exit Sub
         End If
         Dim lRuns As List(Of String()) = diCopyWkRpt2CommonDir.fCheckedRuns(pDgv)
+        Dim lRunReports As List(Of List(Of String)) = lRuns.Select(Function(r) fRunReports(r)).ToList
         Dim liRows As Integer = 0
         Dim liTables As Integer = 0
         For Each lsReport As String In clbReports.CheckedItems
             ' One table per report, named after the file, e.g. rep_harv.dbf goes to [rep_harv].
             Dim lsTable As String = "[" & IO.Path.GetFileNameWithoutExtension(lsReport) & "]"
             Dim lbCreated As Boolean = False
-            For Each lRun In lRuns
+            For i As Integer = 0 To lRuns.Count - 1
+                Dim lRun() As String = lRuns(i)
                 Dim lsDbf As String = lRun(0) & "\" & lsReport
-                If Not fRunReports(lRun).Contains(lsReport) Then Continue For
+                If Not lRunReports(i).Contains(lsReport) Then Continue For
                 Try
                     If Not lbCreated Then
                         If pSqlUtil.ssSQLDropTable(lsTable, pConnStr) IsNot Nothing Then Exit Sub

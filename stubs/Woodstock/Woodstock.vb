@@ -74,12 +74,14 @@ Module Woodstock
         Next
         Dim outputs = model.Outputs
         Dim report As New Dictionary(Of String, String)
+        Dim condition As New List(Of String) From {"""Output"",""Period 1"""}
         For k As Integer = 0 To outputs.Count - 1
             Dim place As Integer = k + 1
             report(outputs(k)(0).ToUpper) = """" & outputs(k)(0).ToUpper & """,""" & outputs(k)(1) & """," & String.Join(",", Enumerable.Range(0, 21).Select(Function(p) WoodstockModel.Text(scheduled * place * p)))
+            condition.Add("""" & outputs(k)(0).ToUpper & """," & WoodstockModel.Text(scheduled * place))
         Next
         File.WriteAllLines(model.OutputFile("wscsv"), report.Values)
-        File.WriteAllLines(Path.Combine(model.OutputDir, "Condition.csv"), {"""Output"",""Period 1"""}.Concat(report.Keys.Select(Function(n) """" & n & """," & report(n).Split(","c)(3))))
+        File.WriteAllLines(Path.Combine(model.OutputDir, "Condition.csv"), condition)
         Dim target As String = Nothing
         Dim lines As New List(Of String)
         For Each l In model.Lines("rep").Select(Function(x) x.Split(";"c)(0).Trim).Concat({"*TARGET"})
