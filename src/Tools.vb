@@ -274,7 +274,7 @@ Public Class Tools
     Private Function lfSetBaseDirFromPri(ByVal iPriPath As String) As String
         For Each l In System.IO.File.ReadAllLines(iPriPath)
             If l.ToLower.Contains("models\common") Then
-                Return l.Split("[")(1).Substring(0, l.Split("[")(1).IndexOf("models\common"))
+                Return l.Split("[")(1).Substring(0, l.Split("[")(1).ToLower.IndexOf("models\common"))
             End If
         Next
         Return Nothing 'No model paths found to set the base dir from
@@ -448,7 +448,7 @@ Public Class Tools
             ' Only files whose name without extension equals the current name exactly, and whose
             ' extension is not in the core list, are moved.
             If System.IO.Path.GetFileNameWithoutExtension(fl) = tbCurrentModelName.Text And Not pWkCoreFileExt.Contains(System.IO.Path.GetExtension(fl).ToLower) Then
-                Dim xFile As String = fl.Replace(tbCurrentModelName.Text, tbNewModelName.Text)
+                Dim xFile As String = System.IO.Path.Combine(pModelDir, System.IO.Path.GetFileName(fl).Replace(tbCurrentModelName.Text, tbNewModelName.Text))
                 System.IO.File.Move(fl, xFile)
                 filecount = True
             End If
@@ -459,7 +459,7 @@ Public Class Tools
             ' A folder matches on the part of its name before the first ".", so "red.aa" matches
             ' the model "red".
             If System.IO.Path.GetFileName(drn).Split(".")(0) = tbCurrentModelName.Text Then
-                Dim xDir As String = drn.Replace(tbCurrentModelName.Text, tbNewModelName.Text)
+                Dim xDir As String = System.IO.Path.Combine(pModelDir, System.IO.Path.GetFileName(drn).Replace(tbCurrentModelName.Text, tbNewModelName.Text))
                 System.IO.Directory.Move(drn, xDir)
                 filecount = True
             End If
@@ -686,7 +686,7 @@ Public Class Tools
             If System.IO.Path.GetExtension(f).ToLower.Trim = ".pri" Then
                 ' A folder with two .pri files receives the copy twice and is counted twice. An
                 ' empty entry makes File.Copy reject the source at the first .pri.
-                If (System.IO.Path.GetDirectoryName(f) & "\" & usrinputname).ToString.ToLower.Trim <> usrinputpath.ToLower.Trim Then
+                If System.IO.Path.Combine(System.IO.Path.GetDirectoryName(f), usrinputname).ToLower.Trim <> usrinputpath.ToLower.Trim Then
                     System.IO.File.Copy(usrinputpath, System.IO.Path.GetDirectoryName(f) & "\" & usrinputname, True)
                     replcount += 1
                 End If

@@ -44,9 +44,10 @@ Public Class ToolsTests
 
     <Test>
     Public Sub J1_StartsOnTheModelFolder()
+        sWrite("red.pri", "*LANDSCAPE [E:\Data\Models\Common\red.lan" & vbCrLf)
         Dim f = fStart()
         Assert.AreEqual("red", f.tbCurrentModelName.Text)
-        Assert.AreEqual("C:\Data\", f.lbBaseDirOld.Text)
+        Assert.AreEqual("E:\Data\", f.lbBaseDirOld.Text)
         Assert.AreEqual(pDir, f.tbModelDir.Text)
         Assert.AreEqual("Woodstock Model [ red.pri ]", f.Text)
     End Sub
@@ -65,13 +66,17 @@ Public Class ToolsTests
 
     <Test>
     Public Sub J2_RenameModel()
-        Directory.CreateDirectory(pDir & "/red.aa")
+        ' The model's folder holds the model's name too: it keeps it.
+        Dim dir As String = pDir & "/red_model"
+        Directory.CreateDirectory(dir & "/red.aa")
+        For Each n In {"red.pri", "red.con"} : File.Move(pDir & "/" & n, dir & "/" & n) : Next
+        Directory.SetCurrentDirectory(dir)
         Dim f = fStart()
         f.tbNewModelName.Text = "blue"
         f.bnModelRename.PerformClick()
-        Assert.IsTrue(File.Exists(pDir & "/blue.pri"))
-        Assert.IsTrue(Directory.Exists(pDir & "/blue.aa"))
-        Assert.IsTrue(File.Exists(pDir & "/red.con"), "core model files keep their names")
+        Assert.IsTrue(File.Exists(dir & "/blue.pri"))
+        Assert.IsTrue(Directory.Exists(dir & "/blue.aa"))
+        Assert.IsTrue(File.Exists(dir & "/red.con"), "core model files keep their names")
         Assert.AreEqual("blue", f.tbCurrentModelName.Text)
         Assert.AreEqual("Woodstock Model [ blue.pri ]", f.Text)
     End Sub
@@ -199,12 +204,14 @@ Public Class ToolsTests
     Public Sub J12_GlobalFileCopyToModelDirectory()
         Directory.CreateDirectory(pDir & "/lib")
         File.WriteAllText(pDir & "/lib/extra.lan", "lan")
+        sWrite("lib/lib.pri") ' the source's own model folder: skipped
         Dim f = fStart()
         Using d As New DialogAnswers("=" & pDir & "/lib/extra.lan")
             f.tsmiGlobalFileCopyToModelDirectoryToolStripMenuItem.PerformClick()
             Assert.That(d.Seen.Last, Does.Contain("1 File Replacement(s) Made."))
         End Using
         Assert.AreEqual("lan", File.ReadAllText(pDir & "/extra.lan"))
+        Assert.AreEqual("lan", File.ReadAllText(pDir & "/lib/extra.lan"))
     End Sub
 
     <Test>
