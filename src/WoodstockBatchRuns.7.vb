@@ -331,11 +331,13 @@ Partial Public Class WoodstockBatchRuns
     End Sub
 
     ''' <summary>
-    ''' One handler serves three menu items. A Tag on the clicked item is appended in parentheses to
-    ''' every output name and switches the output file name. For example, tag X turns OHAFHBYMU into
-    ''' OHAFHBYMU(X).
+    ''' One handler serves the menu item and its 11 tagged items. A Tag on the clicked item is appended
+    ''' in parentheses to every output name and switches the output file name. For example, tag X turns
+    ''' OHAFHBYMU into OHAFHBYMU(X).
     ''' </summary>
-    Private Sub tsmiAppOuts_LoadMyDefaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiAppOuts_LoadMyDefaults.Click, tsmiAppOuts_LoadMyDefaults_CRNLICNPL.Click, tsmiAppOuts_LoadMyDefaults_CRNUNLICC.Click
+    Private Sub tsmiAppOuts_LoadMyDefaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiAppOuts_LoadMyDefaults.Click, _
+        tsmiAppOuts_LoadMyDefaults_CRNLICNPG.Click, tsmiAppOuts_LoadMyDefaults_CRNLICNPL.Click, tsmiAppOuts_LoadMyDefaults_CRNUNLICC.Click, tsmiAppOuts_LoadMyDefaults_CRNUNLICW.Click, tsmiAppOuts_LoadMyDefaults_CRNABWMED.Click, _
+        tsmiAppOuts_LoadMyDefaults_PRVE.Click, tsmiAppOuts_LoadMyDefaults_PRVC.Click, tsmiAppOuts_LoadMyDefaults_PRVW.Click, tsmiAppOuts_LoadMyDefaults_INDE.Click, tsmiAppOuts_LoadMyDefaults_INDC.Click, tsmiAppOuts_LoadMyDefaults_INDW.Click
         dgvAppOuts.Rows.Clear()
         pOutputFileName = "wscsv"
         If My.Forms.Tools.ppModelDir = "xxD:\Projects\forest_modeling\crown\Tools\DALDEVEL Woodstock File Management Tools\GarreDex\GarreDex\bin\Debug" Then

@@ -226,7 +226,6 @@ Partial Class WoodstockBatchRuns
         '
         'cbThreadCnt
         '
-        Me.cbThreadCnt.Enabled = False
         Me.cbThreadCnt.FormattingEnabled = True
         Me.cbThreadCnt.Location = New System.Drawing.Point(558, 2)
         Me.cbThreadCnt.Name = "cbThreadCnt"
@@ -248,7 +247,6 @@ Partial Class WoodstockBatchRuns
         'lbThreadCnt
         '
         Me.lbThreadCnt.AutoSize = True
-        Me.lbThreadCnt.Enabled = False
         Me.lbThreadCnt.Location = New System.Drawing.Point(499, 5)
         Me.lbThreadCnt.Name = "lbThreadCnt"
         Me.lbThreadCnt.Size = New System.Drawing.Size(63, 13)

@@ -4,7 +4,6 @@ Imports FastDBF
 Public Class diExportWk2Mssql
 
     Private pMsg As New diMessageBox
-    Private pSql As New diSqlserverDatabaseBrowser
     Private pSqlUtil As New myUtilities_SQL
     Private pConnStr As String = Nothing
     Private pDgv As DataGridView
@@ -37,9 +36,11 @@ Public Class diExportWk2Mssql
     End Function
 
     Private Sub bnConnect_Click(sender As System.Object, e As System.EventArgs) Handles bnConnect.Click
-        If pSql.ShowDialog = Windows.Forms.DialogResult.OK Then
-            pConnStr = pSql.sbDatabaseConnectionString
-            lbConnection.Text = pSql.sbServerName & " / " & pSql.sbDatabaseName
+        ' A new browser each press: its Load shrinks the window once.
+        Dim lSql As New diSqlserverDatabaseBrowser
+        If lSql.ShowDialog = Windows.Forms.DialogResult.OK Then
+            pConnStr = lSql.sbDatabaseConnectionString
+            lbConnection.Text = lSql.sbServerName & " / " & lSql.sbDatabaseName
         End If
     End Sub
 

@@ -181,6 +181,8 @@ Public Class BatchRunsTests
         b.tsmiAppOuts_LoadMyDefaults_CRNLICNPL.PerformClick()
         Assert.AreEqual(11, b.dgvAppOuts.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
         Assert.AreEqual("OHAFHBYMU(CRNLICNPL)", b.dgvAppOuts.Rows(0).Cells("oName").Value)
+        b.tsmiAppOuts_LoadMyDefaults_INDW.PerformClick()
+        Assert.AreEqual("OHAFHBYMU(INDW)", b.dgvAppOuts.Rows(0).Cells("oName").Value)
         b.tsmiAppOuts_LoadMyDefaults.PerformClick()
         Assert.AreEqual("OHAFHBYMU", b.dgvAppOuts.Rows(0).Cells("oName").Value)
         Using New DialogAnswers("Yes")
@@ -298,6 +300,7 @@ Public Class BatchRunsTests
         Assert.IsFalse(b.cbSolveTimeLimit.Enabled)
         b.ckSolveTimeLimit.Checked = True
         Assert.IsTrue(b.cbSolveTimeLimit.Enabled And b.cbSolveTimeLimitTermination.Enabled)
+        Assert.IsTrue(b.cbThreadCnt.Enabled, "usable before the first batch")
         b.cbThreadCnt.SelectedIndex = b.cbThreadCnt.Items.Count - 1
         Assert.AreEqual(Environment.ProcessorCount.ToString, b.cbThreadCnt.Text)
     End Sub

@@ -26,23 +26,27 @@ Public Class SqlExportTests
         End Using
     End Sub
 
-    ''' <summary>Answers the export dialog: pick the database with the given password, export, close.</summary>
-    Private Shared Function fExport(ByVal password As String) As Object()
+    ''' <summary>
+    ''' Answers the export dialog: pick the database with the given password (presses times, each browser's
+    ''' height kept in heights), export, close.
+    ''' </summary>
+    Private Shared Function fExport(ByVal password As String, Optional ByVal presses As Integer = 1, Optional ByVal heights As List(Of Integer) = Nothing) As Object()
         Dim exporter As Action(Of Form) = Sub(dlg)
                                               Dim ex = DirectCast(dlg, diExportWk2Mssql)
-                                              ex.bnConnect.PerformClick()
+                                              For i = 1 To presses : ex.bnConnect.PerformClick() : Next
                                               ex.bnExport.PerformClick()
                                               ex.bnClose.PerformClick()
                                           End Sub
         Dim browser As Action(Of Form) = Sub(dlg)
                                              Dim br = DirectCast(dlg, diSqlserverDatabaseBrowser)
+                                             If heights IsNot Nothing Then heights.Add(br.Height)
                                              br.cbDatabases.SelectedItem = "WkTest"
                                              br.rbScecurityUser.Checked = True
                                              br.tbUser.Text = "gdx"
                                              br.tbPassword.Text = password
                                              br.OK_Button.PerformClick()
                                          End Sub
-        Return {exporter, browser}
+        Return New Object() {exporter}.Concat(Enumerable.Repeat(Of Object)(browser, presses)).ToArray
     End Function
 
     <SetUp>
@@ -75,10 +79,12 @@ Public Class SqlExportTests
     <Test>
     Public Sub B9_AWrongLoginReachesTheCodesMessage()
         Dim b = fOpenBatch()
-        Using d As New DialogAnswers(fExport("wrong"))
+        Dim heights As New List(Of Integer)
+        Using d As New DialogAnswers(fExport("wrong", 3, heights))
             b.tsExportWkResultsToMssql.PerformClick()
             Assert.That(d.Seen.Last, Does.Contain("Error: Unable to connect to the database: 'Login failed for user 'gdx'."))
         End Using
+        Assert.That(heights, Has.Count.EqualTo(3).And.All.EqualTo(heights(0)), "each Select Database shows the browser whole")
         Assert.AreEqual("old row", fQuery("SELECT * FROM [rep_harv]").Rows(0)(0), "nothing was exported")
     End Sub
 
