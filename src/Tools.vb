@@ -426,22 +426,25 @@ Public Class Tools
 
     Private Sub bnBaseDirUpdate_Click(sender As System.Object, e As System.EventArgs) Handles bnBaseDirUpdate.Click
         ' In the .pri the base path follows "[", so the "[" prefix limits the replacement to those
-        ' path entries. The other files are replaced on the bare path.
+        ' path entries. The other files are replaced on the bare path. With no base path read from
+        ' the .pri there is nothing to replace.
+        If pModelBaseDir = Nothing Then Exit Sub
         sFindReplaceTextfile(pModelDir, "*.pri", "[" & pModelBaseDir, "[" & tbBaseDirNew.Text.Trim, True) 'pri has "[" before base dir path
         sFindReplaceTextfile(pModelDir, "*.con", pModelBaseDir, tbBaseDirNew.Text.Trim, True)
         sFindReplaceTextfile(pModelDir, "*.maps", pModelBaseDir, tbBaseDirNew.Text.Trim, True)
         sFindReplaceTextfile(pModelDir, "*.cfg", pModelBaseDir, tbBaseDirNew.Text.Trim, True)
-        ' Only the label changes here. pModelBaseDir keeps the value read at load, and that value
-        ' is what the replacements use.
+        ' The new base is what the next update replaces.
+        pModelBaseDir = tbBaseDirNew.Text.Trim
         lbBaseDirOld.Text = tbBaseDirNew.Text.Trim
     End Sub
 
     ''' <summary>
     ''' This also handles the base-directory button, so updating the base directory runs the rename
-    ''' pass too.
+    ''' pass too. With no new name there is nothing to rename to.
     ''' </summary>
     Private Sub bnModelRename_Click(sender As System.Object, e As System.EventArgs) Handles bnModelRename.Click, bnBaseDirUpdate.Click
         Dim filecount As Boolean = False
+        If tbNewModelName.Text.Trim = "" Then Exit Sub
 
         'Rename Files
         For Each fl In System.IO.Directory.GetFiles(pModelDir)
@@ -563,9 +566,9 @@ Public Class Tools
     End Sub
 
     Private Sub bnCleanUserSpecified_Click(sender As System.Object, e As System.EventArgs) Handles bnCleanUserSpecified.Click
-        ' Cancel returns an empty string, which reaches the name match as an entry that matches
-        ' every file.
+        ' Cancel returns an empty string, which would match every file, so nothing is deleted then.
         Dim usrinputpath As String = InputBox("Enter The Woodstock File Path/Name:", "Copy WK File to Model Direcrories: Input Step 1...")
+        If usrinputpath = "" Then Exit Sub
 
         Dim xlst As New List(Of String)
         xlst.Add(usrinputpath)
@@ -772,22 +775,24 @@ Public Class Tools
         ssMainProgress.Value = 90
         System.Windows.Forms.Application.DoEvents()
         ' The run blocks until the model process exits, and the opt rework that follows reads the
-        ' report the run leaves in the sub-model folder. The return value is not checked here.
-        edRunWoodstockModel(sEdModelDir)
+        ' report the run leaves in the sub-model folder, so it is skipped when the run fails.
+        Dim pbRunOk As Boolean = edRunWoodstockModel(sEdModelDir)
 
         ssMainLabel.Text = "Building Ecodistrict" & uEd & " Sub-Model: Rebuild Harvest Constraints in Optimization Section..."
         ssMainProgress.Value = 95
         System.Windows.Forms.Application.DoEvents()
         Dim pOptFilePath As String = sEdModelDir & "\" & pModelName & ".opt"
         Dim pOptRepFilePath As String = sEdModelDir & "\" & "REP_ECOD_OPT.CSV"
-        ' File.Copy without overwrite throws when the target exists, so any earlier backup is
-        ' deleted first.
-        If File.Exists(pOptFilePath.Replace(".opt", "_preEcod.opt")) = True Then File.Delete(pOptFilePath.Replace(".opt", "_preEcod.opt"))
-        File.Copy(pOptFilePath, pOptFilePath.Replace(".opt", "_preEcod.opt"))
-        ' edOptReformat reads the whole .opt before WriteAllLines opens it, so the same path can
-        ' be both input and output. If REP_ECOD_OPT.CSV is absent, the .opt is written empty, and
-        ' the _preEcod.opt copy made just before still holds the previous text.
-        IO.File.WriteAllLines(pOptFilePath, edOptReformat(pOptFilePath, pOptRepFilePath))
+        If pbRunOk Then
+            ' File.Copy without overwrite throws when the target exists, so any earlier backup is
+            ' deleted first.
+            If File.Exists(pOptFilePath.Replace(".opt", "_preEcod.opt")) = True Then File.Delete(pOptFilePath.Replace(".opt", "_preEcod.opt"))
+            File.Copy(pOptFilePath, pOptFilePath.Replace(".opt", "_preEcod.opt"))
+            ' edOptReformat reads the whole .opt before WriteAllLines opens it, so the same path can
+            ' be both input and output. If REP_ECOD_OPT.CSV is absent, the .opt is written empty, and
+            ' the _preEcod.opt copy made just before still holds the previous text.
+            IO.File.WriteAllLines(pOptFilePath, edOptReformat(pOptFilePath, pOptRepFilePath))
+        End If
 
         If pbEcodSpa = True Then
             'Enable the stand adjusted yields formulation for the ecodistrict model
@@ -876,9 +881,8 @@ Public Class Tools
             'Transfer the shapefiles belonging to the current ecodistrict
             '---------------------------------------------------------------------
             For Each file In System.IO.Directory.GetFiles(pModelDirSpatialTLB)
-                ' The test is on the full path, so the ecodistrict text anywhere in it, including
-                ' folder names, selects the file.
-                If file.Contains(sEd) Then
+                ' The test is on the file name, so folder names holding the number select nothing.
+                If IO.Path.GetFileName(file).Contains(sEd) Then
                     IO.File.Copy(file, sEdDirSpatial & "\" & IO.Path.GetFileName(file))
                 ElseIf Path.GetExtension(file) = ".prg" AndAlso IO.Path.GetFileName(file).StartsWith("_ed_") Then
                     'Transfer anything that is a program that starts with _ed_ as these are tools supporting the ecod building process...
@@ -1013,8 +1017,8 @@ Public Class Tools
                             ' "*PRESCRIPTION P" line, then a line whose second space-separated
                             ' token lists the ecodistricts, and it ends at the next blank line. If
                             ' that token does not contain the ecodistrict number, the comment and
-                            ' the whole block are skipped.
-                            If allLnsRgm(i).StartsWith(";") AndAlso allLnsRgm(i + 1).StartsWith("*PRESCRIPTION P") AndAlso allLnsRgm(i + 2).Trim.Split(" ")(1).Contains(sEd) = False Then
+                            ' the whole block are skipped. A block with no such token is kept.
+                            If allLnsRgm(i).StartsWith(";") AndAlso i + 2 < allLnsRgm.Length AndAlso allLnsRgm(i + 1).StartsWith("*PRESCRIPTION P") AndAlso allLnsRgm(i + 2).Trim.Split(" ").Length > 1 AndAlso allLnsRgm(i + 2).Trim.Split(" ")(1).Contains(sEd) = False Then
                                 'Skip to the end of the current prescription....
                                 i += 1
                                 While i < allLnsRgm.Length AndAlso allLnsRgm(i).Trim.Length > 0
@@ -1233,7 +1237,7 @@ Public Class Tools
             Next
 
             If BAndOne Then
-                Dim iconPthStr As String = optFileName.Replace("opt", "con")
+                Dim iconPthStr As String = IO.Path.ChangeExtension(optFileName, ".con")
                 Dim arConFle() As String = System.IO.File.ReadAllLines(iconPthStr)
                 Dim lnFleCon As New List(Of String)
                 For iCon As Integer = 0 To arConFle.Length - 1
@@ -1621,6 +1625,7 @@ Public Class Tools
                     End If
                 ElseIf curLn.Trim.StartsWith(";Fixed Budget") Then
                     blnConSilvCost = True
+                    allLns.Add(curLn)
                 ElseIf blnConSilvCost = True Then
                     If curLn.Trim.StartsWith(";Fixed Area Control") Then
                         blnConSilvCost = False

@@ -40,11 +40,11 @@ Public Class WoodstockFileTools
                             Else
                                 ' Both branches add the folder, so every match is returned; the
                                 ' comparison only changes which path later folders are measured
-                                ' against. Val reads six characters from index 3 of the folder
-                                ' name and stops at the first non-digit, and a name shorter than
-                                ' nine characters makes Substring throw.
-                                Dim ldblOld As Double = Val(lsResult.Trim.Replace("\" & lsEng, "").Split("\")(lsD.Trim.Split("\").Length - 1).Substring(3, 6))
-                                Dim ldblNew As Double = Val(lsD.Trim.Split("\")(lsD.Trim.Split("\").Length - 1).Substring(3, 6))
+                                ' against. Val reads up to six characters from index 3 of the
+                                ' folder name and stops at the first non-digit; a shorter name
+                                ' reads as 0.
+                                Dim ldblOld As Double = Val(Mid(lsResult.Trim.Replace("\" & lsEng, "").Split("\")(lsD.Trim.Split("\").Length - 1), 4, 6))
+                                Dim ldblNew As Double = Val(Mid(lsD.Trim.Split("\")(lsD.Trim.Split("\").Length - 1), 4, 6))
                                 If ldblNew > ldblOld Then
                                     lsResult = lsD & "\" & lsEng
                                     lslOutList.Add(lsResult)
@@ -63,7 +63,7 @@ Public Class WoodstockFileTools
     End Function
 
     Public Shared Function fSeqFileCommentOutSmallAreas(ff As String, Optional iMinArea As Double = 0.00001, Optional iSupressMsgBox As Boolean = False, Optional iDelete As Boolean = False) As Boolean
-        Dim lfBackupFile As String = ff.Replace("seq", "bkseq")
+        Dim lfBackupFile As String = Strings.Replace(ff, "seq", "bkseq", Compare:=CompareMethod.Text)
         Dim liCnt As Integer = 0
         Dim ldblAreaSum As Double = 0
 
@@ -149,7 +149,7 @@ Public Class WoodstockFileTools
     End Function
 
     Public Shared Function fSeqFileCommentOutDeathActions(ff As String) As Boolean
-        Dim lfBackupFile As String = ff.Replace("seq", "bkseq")
+        Dim lfBackupFile As String = Strings.Replace(ff, "seq", "bkseq", Compare:=CompareMethod.Text)
         Dim liCnt As Integer = 0
         Dim ldblAreaSum As Double = 0
 
@@ -206,10 +206,10 @@ Public Class WoodstockFileTools
         'Delete lines in a wk file if they contain any of the '|' separated strings in 'iFind'
 
         Dim llsFind As New List(Of String)
-        ' An empty segment, from an empty iFind or a doubled or trailing "|", matches every line,
-        ' because Contains("") is always True.
+        ' An empty segment, from an empty iFind or a doubled or trailing "|", would match every
+        ' line, because Contains("") is always True, so it is left out.
         For Each lsL As String In iFind.Split("|")
-            llsFind.Add(lsL)
+            If lsL <> "" Then llsFind.Add(lsL)
         Next
         Dim lbCommentLine As Boolean = False
         Dim lsExt As String = Path.GetExtension(ff)

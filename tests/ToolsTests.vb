@@ -9,8 +9,8 @@ Public Class ToolsTests
 
     <SetUp>
     Public Sub SetUp()
-        ' The folder name holds no digits: the ecodistrict job selects files by the number anywhere in their path.
-        pDir = Path.Combine(Path.GetTempPath, "gdx_" & New String(Guid.NewGuid.ToString("N").Take(8).Select(Function(c) ChrW(AscW("g"c) + Convert.ToInt32(c.ToString, 16))).ToArray))
+        ' The folder name holds 5, the ecodistrict the J13 tests build: only file names select spatial files.
+        pDir = Path.Combine(Path.GetTempPath, "gdx5_" & New String(Guid.NewGuid.ToString("N").Take(8).Select(Function(c) ChrW(AscW("g"c) + Convert.ToInt32(c.ToString, 16))).ToArray))
         Directory.CreateDirectory(pDir & "/Scenarios/s1")
         File.WriteAllText(pDir & "/red.pri", "*LANDSCAPE [C:\Data\models\common\red.lan" & vbCrLf & "*AREAS red.are" & vbCrLf)
         File.WriteAllText(pDir & "/red.con", "  base C:\Data\models\common" & vbCrLf)
@@ -84,14 +84,28 @@ Public Class ToolsTests
     <Test>
     Public Sub J3_UpdateBaseDirectory()
         Dim f = fStart()
+        f.tbNewModelName.Text = "" ' as a rename leaves it: nothing is renamed
         f.tbBaseDirNew.Text = "D:\New\"
         Using d As New DialogAnswers
             f.bnBaseDirUpdate.PerformClick()
             Assert.That(d.Seen(0), Does.Contain("Replaced 1 occurances in 1 files."))
+            f.tbBaseDirNew.Text = "F:\Other\"
+            f.bnBaseDirUpdate.PerformClick()
         End Using
-        Assert.That(File.ReadAllText(pDir & "/red.pri"), Does.StartWith("*LANDSCAPE [D:\New\models\common\red.lan"))
-        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("base D:\New\models\common"))
-        Assert.AreEqual("D:\New\", f.lbBaseDirOld.Text)
+        Assert.That(File.ReadAllText(pDir & "/red.pri"), Does.StartWith("*LANDSCAPE [F:\Other\models\common\red.lan"), "a second update replaces the first")
+        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("base F:\Other\models\common"))
+        Assert.AreEqual("F:\Other\", f.lbBaseDirOld.Text)
+    End Sub
+
+    <Test>
+    Public Sub J3_UpdateBaseDirectoryWithNoBaseInThePriChangesNothing()
+        sWrite("red.pri", "*LANDSCAPE [red.lan" & vbCrLf)
+        Dim f = fStart()
+        f.tbBaseDirNew.Text = "D:\New\"
+        Using New DialogAnswers
+            f.bnBaseDirUpdate.PerformClick()
+        End Using
+        Assert.AreEqual("*LANDSCAPE [red.lan" & vbCrLf, File.ReadAllText(pDir & "/red.pri"))
     End Sub
 
     <Test>
@@ -159,6 +173,10 @@ Public Class ToolsTests
         End Using
         Assert.IsFalse(File.Exists(pDir & "/notes_old.txt"))
         Assert.IsTrue(File.Exists(pDir & "/keep.txt"))
+        Using New DialogAnswers("Cancel")
+            f.bnCleanUserSpecified.PerformClick()
+        End Using
+        Assert.IsTrue(File.Exists(pDir & "/keep.txt"), "Cancel deletes nothing")
     End Sub
 
     <Test>
@@ -225,6 +243,9 @@ Public Class ToolsTests
         Dim lines = File.ReadAllLines(pDir & "/red.seq")
         Assert.AreEqual(1, lines.Count(Function(l) l.StartsWith(";la;") AndAlso l.Contains("0.000001")))
         Assert.IsTrue(File.Exists(pDir & "/red.bkseq"))
+        sWrite("BLUE.SEQ", fSeq(" 0.000001 x"))
+        Assert.IsTrue(WoodstockFileTools.fSeqFileCommentOutSmallAreas(pDir & "/BLUE.SEQ", 0.00001, True))
+        Assert.That(File.ReadAllText(pDir & "/BLUE.SEQ"), Does.Contain(";la;"), "an upper-case name keeps its file")
     End Sub
 
     <Test>
@@ -236,6 +257,11 @@ Public Class ToolsTests
             Assert.That(d.Seen.Single, Does.Contain("1 Seq File Lines Commented out"))
         End Using
         Assert.AreEqual(1, File.ReadAllLines(pDir & "/red.seq").Count(Function(l) l.StartsWith(";la;") AndAlso l.Contains("_DEATH")))
+        sWrite("BLUE.SEQ", fSeq(" 5 _DEATH x"))
+        Using New DialogAnswers
+            Assert.IsTrue(WoodstockFileTools.fSeqFileCommentOutDeathActions(pDir & "/BLUE.SEQ"))
+        End Using
+        Assert.That(File.ReadAllText(pDir & "/BLUE.SEQ"), Does.Contain(";la;"), "an upper-case name keeps its file")
     End Sub
 
     <Test>
@@ -311,7 +337,7 @@ Public Class ToolsTests
         Assert.IsTrue(Directory.Exists(ed & "Spatial/base"))
         Assert.IsTrue(File.Exists(ed & "Scenarios/i000_OrigRegionResult/red._opt"))
         Assert.IsTrue(File.Exists(ed & "Scenarios/j000_NoStandAdjYields/red._are"))
-        Assert.IsTrue(File.Exists(ed & "red_preEcod.opt"))
+        Assert.AreEqual({"*OBJECTIVE"}, File.ReadAllLines(ed & "red.opt"), "the run failed, so the .opt is not reworked")
         Assert.IsTrue(File.Exists(ed & "red.cfg"))
     End Sub
 
@@ -441,13 +467,17 @@ Public Class ToolsTests
         Dim lines = File.ReadAllLines(pDir & "/red.are")
         Assert.AreEqual({"*A ED5 1"}, lines.Where(Function(l) l.StartsWith("*A")).ToArray)
         Assert.AreEqual(3, File.ReadAllLines(pDir & "/redbk.are").Length)
+        Using d As New DialogAnswers("No")
+            WoodstockFileTools.fWkFileDeleteLinesContaining(pDir & "/redbk.are", "ed6||ED7|")
+            Assert.That(d.Seen(0), Does.Contain("This will Delete 2 Lines from"), "empty segments match nothing")
+        End Using
     End Sub
 
     <Test>
     Public Sub Ecodistrict_FiltersPrescriptionsAndMaps()
         sWrite("red.run", "")
         sWrite("red.opt", "")
-        sWrite("red.rgm", String.Join(vbCrLf, {"*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "; rx 2", "*PRESCRIPTION P2", " _ED ED6", " b", "", "", "*END"}))
+        sWrite("red.rgm", String.Join(vbCrLf, {"*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "; rx 2", "*PRESCRIPTION P2", " _ED ED6", " b", "", "; rx 3", "*PRESCRIPTION P3", " c", "", "*END", "; end"}))
         sWrite("red.maps", String.Join(vbCrLf, {"*SHAPEFILELOCATION C:\shp", " L .\spatial\base\elc_ecod_line.shp"}))
         Dim f = fStart()
         Using New DialogAnswers("=5")
@@ -455,7 +485,7 @@ Public Class ToolsTests
         End Using
         Dim ed As String = pDir & "/_Ecodistrict/ED5/"
         Assert.AreEqual({";" & New String("-"c, 50), ";ECOD Change: removed any rx not in ED5", ";" & New String("-"c, 50),
-                         "*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "*END"}, File.ReadAllLines(ed & "red.rgm"))
+                         "*REGIME rPB", "; rx 1", "*PRESCRIPTION P1", " _ED ED5,ED6", " a", "", "; rx 3", "*PRESCRIPTION P3", " c", "", "*END", "; end"}, File.ReadAllLines(ed & "red.rgm"))
         Assert.AreEqual({"*SHAPEFILELOCATION .\spatial\", " L .\spatial\base\elc_ecod\elc_ecod5_line.shp"}, File.ReadAllLines(ed & "red.maps"))
     End Sub
 
