@@ -6,6 +6,7 @@ Public Class diSqlserverDatabaseBrowser
     Private Const pPropertyCategoryDesc As String = "Woodstock File Mangement Tool Database Browser Attribute"
 
     Private pServerListSearch As Boolean = False
+    Private pDboSelection As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -29,35 +30,38 @@ Public Class diSqlserverDatabaseBrowser
 
     Private Sub Me_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.sClearDialog()
-        If Me.pServerListSearch Then
-            ' Returns a DataTable with a Name column per instance found on the network; the search
-            ' can take several seconds.
-            Dim lDbt As Object = Microsoft.SqlServer.Management.Smo.SmoApplication.EnumAvailableSqlServers
-            If lDbt.rows.count > 0 Then
-                Me.cbServers.Enabled = True
-                For Each ldbr As DataRow In lDbt.Rows
-                    Me.cbServers.Items.Add(ldbr("Name").ToString)
-                Next
+        ' A dialog made with a server and database keeps them.
+        If Me.cbServers.Items.Count = 0 Then
+            Me.sClearDialog()
+            If Me.pServerListSearch Then
+                ' Returns a DataTable with a Name column per instance found on the network; the search
+                ' can take several seconds.
+                Dim lDbt As Object = Microsoft.SqlServer.Management.Smo.SmoApplication.EnumAvailableSqlServers
+                If lDbt.rows.count > 0 Then
+                    Me.cbServers.Enabled = True
+                    For Each ldbr As DataRow In lDbt.Rows
+                        Me.cbServers.Items.Add(ldbr("Name").ToString)
+                    Next
+                Else
+                    ' The placeholder is never selected and cbServers stays disabled from
+                    ' sClearDialog, so no database lookup runs for it.
+                    Me.cbServers.Items.Add("No Servers Detected")
+                End If
             Else
-                ' The placeholder is never selected and cbServers stays disabled from
-                ' sClearDialog, so no database lookup runs for it.
-                Me.cbServers.Items.Add("No Servers Detected")
+                'Add Preset Servers Here
+                Me.cbServers.Enabled = True
+                Me.cbServers.Items.Add(My.Settings.SqlServerName)
+                ' Selecting the preset raises cbServers_SelectedIndexChanged at once, so the database
+                ' list loads without user action.
+                Me.cbServers.SelectedIndex = 0
             End If
-        Else
-            'Add Preset Servers Here
-            Me.cbServers.Enabled = True
-            Me.cbServers.Items.Add(My.Settings.SqlServerName)
-            ' Selecting the preset raises cbServers_SelectedIndexChanged at once, so the database
-            ' list loads without user action.
-            Me.cbServers.SelectedIndex = 0
         End If
 
-        'Set Default Dialog Setup
-        Me.sbEnableDatabaseObjectSelection = False
-        ' Takes off 24 pixels, the height of the now hidden pnDbo; the bottom-anchored pnSecurity
+        'Set Default Dialog Setup: object selection as the caller set it, off by default
+        Me.sbEnableDatabaseObjectSelection = Me.pDboSelection
+        ' Takes off 24 pixels, the height of the hidden pnDbo; the bottom-anchored pnSecurity
         ' and buttons move up with the edge.
-        Me.Height = Me.Size.Height - 24
+        If Not Me.pDboSelection Then Me.Height = Me.Size.Height - 24
 
     End Sub
 
@@ -93,10 +97,10 @@ Public Class diSqlserverDatabaseBrowser
      Description("Enables Database Object (Table/DataView) Selection.")> _
     Public Property sbEnableDatabaseObjectSelection() As Boolean
         Get
-            ' The panel's visibility is the only stored state for this setting.
-            Return Me.pnDbo.Visible
+            Return Me.pDboSelection
         End Get
         Set(ByVal Value As Boolean)
+            Me.pDboSelection = Value
             Me.pnDbo.Visible = Value
             Me.pnDbo.Enabled = Value
         End Set
@@ -233,6 +237,7 @@ Public Class diSqlserverDatabaseBrowser
             End If
         Catch lexErr As System.Exception
             Dim lsMsg As String = lexErr.Message
+            MsgBox(lsMsg)
         End Try
 
     End Sub
@@ -277,6 +282,7 @@ Public Class diSqlserverDatabaseBrowser
             End If
         Catch lexErr As System.Exception
             Dim lsMsg As String = lexErr.Message
+            MsgBox(lsMsg)
         End Try
     End Sub
 

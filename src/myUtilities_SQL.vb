@@ -21,6 +21,7 @@ Public Class myUtilities_SQL
             ' Tables(0) then throws.
             Return DS.Tables(0)
         Catch ex As Exception
+            conn.Close()
             Return Nothing
         End Try
 
@@ -64,6 +65,7 @@ Public Class myUtilities_SQL
             Do While Not lars.IsCompleted
                 System.Threading.Thread.Sleep(100)
             Loop
+            lcnRH.Close()
             Return Nothing
         Catch ex As Exception
             ''If something goes wrong during the Open() operation (i.e wrong user credentials)
@@ -101,6 +103,9 @@ Public Class myUtilities_SQL
             Do While Not lars.IsCompleted
                 System.Threading.Thread.Sleep(100)
             Loop
+            ' End raises an error of the statement itself, such as a missing source table.
+            lcmRH.EndExecuteNonQuery(lars)
+            lcnRH.Close()
             Return Nothing
         Catch ex As Exception
             ''If something goes wrong during the Open() operation (i.e wrong user credentials)
@@ -127,26 +132,29 @@ Public Class myUtilities_SQL
         ''Read .dbf Records into DataRows
         Dim lRec As New DbfRecord(lDbf.Header)
         Dim idr As DataRow
-        For i As Integer = 0 To lDbf.Header.RecordCount - 1
-            ''Create DataRow 
-            idr = idt.NewRow
+        Try
+            For i As Integer = 0 To lDbf.Header.RecordCount - 1
+                ''Create DataRow 
+                idr = idt.NewRow
 
-            ''Read next line from dBase database
-            If lDbf.Read(i, lRec) Then
-                ''Put all columns and their values into the DataRow
-                For j As Integer = 0 To lDbf.Header.ColumnCount - 1
+                ''Read next line from dBase database
+                If lDbf.Read(i, lRec) Then
+                    ''Put all columns and their values into the DataRow
+                    For j As Integer = 0 To lDbf.Header.ColumnCount - 1
 
-                    Dim lsTableColumnName As String = lDbf.Header(j).Name
-                    ' idt must already have a column for every dBase field name, or this
-                    ' assignment throws.
-                    idr(lsTableColumnName) = lRec(lsTableColumnName)
-                Next
-            End If
-            ' A record that Read cannot return is still added, as a row with no values set.
-            idt.Rows.Add(idr)
-        Next
-
-        lDbf.Close()
+                        Dim lsTableColumnName As String = lDbf.Header(j).Name
+                        ' idt must already have a column for every dBase field name, or this
+                        ' assignment throws.
+                        idr(lsTableColumnName) = lRec(lsTableColumnName)
+                    Next
+                End If
+                ' A record that Read cannot return is still added, as a row with no values set.
+                idt.Rows.Add(idr)
+            Next
+        Finally
+            ' The dBase file is closed even when a row fails.
+            lDbf.Close()
+        End Try
 
         ' The rows are added to the caller's table, which is also the one returned.
         Return idt

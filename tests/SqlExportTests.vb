@@ -99,17 +99,27 @@ Public Class SqlExportTests
             br.cbDbo.SelectedItem = "View"
             Assert.That(br.cbDboName.Items.Cast(Of String), Has.Member("v_harv"))
         End Using
+        Using br As New diSqlserverDatabaseBrowser("127.0.0.1", "WkTest")
+            br.sbEnableDatabaseObjectSelection = True
+            br.Show()
+            Assert.AreEqual("127.0.0.1 / WkTest", br.sbServerName & " / " & br.sbDatabaseName, "the given server and database are kept")
+            Assert.IsTrue(br.pnDbo.Visible, "object selection as the caller set it")
+        End Using
     End Sub
 
     <Test>
     Public Sub SqlUtilitiesDropCopyStructureAndQuery()
         Dim util As New myUtilities_SQL
-        Assert.IsNull(util.ssSQLCopyTableStructure("[rep_harv]", "[rep_copy]", Db))
-        Threading.Thread.Sleep(500)
+        ' One pooled connection: each call must give its connection back for the next to open.
+        Dim onePool As String = Db & ";Max Pool Size=1;Connect Timeout=3"
+        Using New DialogAnswers
+            Assert.IsNull(util.ssSQLCopyTableStructure("[rep_harv]", "[rep_copy]", onePool))
+            Assert.IsNotNull(util.ssSQLCopyTableStructure("[no_such_table]", "[rep_none]", onePool), "a failed copy is reported")
+        End Using
         Assert.AreEqual({"old"}, util.fnExecSqlAsDatatable("SELECT * FROM [rep_copy]", Db).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
         Assert.AreEqual(0, util.fnExecSqlAsDatatable("SELECT * FROM [rep_copy]", Db).Rows.Count, "structure only")
         Assert.That(util.fnExecSqlAsListOfString("SELECT name FROM sys.tables", Db), Has.Member("rep_copy"))
-        Assert.IsNull(util.ssSQLDropTable("[rep_copy]", Db))
+        Assert.IsNull(util.ssSQLDropTable("[rep_copy]", onePool))
         Threading.Thread.Sleep(500)
         Assert.That(util.fnExecSqlAsListOfString("SELECT name FROM sys.tables", Db), Has.No.Member("rep_copy"))
         Assert.IsNull(util.fnExecSqlAsDatatable("SELECT * FROM [no_such_table]", Db), "a failed query gives Nothing")
