@@ -7,19 +7,22 @@ Partial Public Class WoodstockBatchRuns
 
 
     Private Sub lsAddLocalEventHandlers()
+        ' The handler is shared, so a window opened again adds it only once.
+        RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf AssemblyResolve
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf AssemblyResolve
     End Sub
 
-    Private Function AssemblyResolve(ByVal sender As Object, ByVal e As System.ResolveEventArgs) As System.Reflection.Assembly
-        ' Every failed assembly resolve in this AppDomain is answered with this one embedded
-        ' assembly, whatever name was requested, and the resource is read and loaded again on each
-        ' call.
-        Dim dataStream As Object = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("GarreDex.ParseSEQFileGoals.dll")
-        ' The upper bound is Length - 1, so the buffer holds exactly Length bytes, read in a
-        ' single call.
-        Dim dataBuffer(dataStream.Length - 1) As Byte
-        dataStream.Read(dataBuffer, 0, dataBuffer.Length)
-        Return Reflection.Assembly.Load(dataBuffer)
+    Private Shared Function AssemblyResolve(ByVal sender As Object, ByVal e As System.ResolveEventArgs) As System.Reflection.Assembly
+        ' Only the embedded ParseSEQFileGoals assembly is answered here; other names are left to
+        ' the runtime.
+        If e.Name.Split(",")(0) <> "ParseSEQFileGoals" Then Return Nothing
+        Using dataStream As IO.Stream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("GarreDex.ParseSEQFileGoals.dll")
+            ' The upper bound is Length - 1, so the buffer holds exactly Length bytes, read in a
+            ' single call.
+            Dim dataBuffer(dataStream.Length - 1) As Byte
+            dataStream.Read(dataBuffer, 0, dataBuffer.Length)
+            Return Reflection.Assembly.Load(dataBuffer)
+        End Using
     End Function
 
     Private Sub WoodstockBatchRuns_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -183,7 +186,8 @@ Partial Public Class WoodstockBatchRuns
         ' AbortProcessing and threadStart exactly.
         If bnRunWk.Text = "AbortProcessing" Then
             AbortProcessing()
-            sControlLock(True)
+            ' Declined, the runs go on with the controls locked.
+            If Not gbThreadsRunning Then sControlLock(True)
         ElseIf bnRunWk.Text = "StartProcessing" Then
             sControlLock(False)
             StartProcessing()
@@ -222,7 +226,8 @@ Partial Public Class WoodstockBatchRuns
             Exit Sub
         End If
 
-        For Each ppp As Object In gaThreadPool
+        ' Copies are walked, as the dispatcher may still be adding threads and processes.
+        For Each ppp As Object In gaThreadPool.ToArray
             If DirectCast(ppp, Thread).Name.Contains("wk") Then
                 If DirectCast(ppp, Thread).IsAlive Then
                     DirectCast(ppp, Thread).Abort()
@@ -232,7 +237,7 @@ Partial Public Class WoodstockBatchRuns
 
         ' External processes are killed separately, because aborting the managed threads does not
         ' end them.
-        For Each ppp As Object In gaProcessPool
+        For Each ppp As Object In gaProcessPool.ToArray
             If Not DirectCast(ppp, Process).HasExited Then
                 DirectCast(ppp, Process).Kill()
             End If
@@ -310,9 +315,10 @@ Partial Public Class WoodstockBatchRuns
         Next
 
         Dim wkRuning As Boolean = True
-        ' The loop ends only when every checked row's status contains "Completed" or "Failed", so
-        ' the run code must set one of these words.
+        ' The loop ends when every checked row's status contains "Completed" or "Failed", so the
+        ' run code must set one of these words. With no row checked it ends at once.
         While wkRuning
+            wkRuning = False
             For i As Integer = 0 To dgv.Rows.Count - 1
                 If dgv.Rows(i).Cells(1).Value = True Then
                     If Not dgv.Rows(i).Cells("status").Value.ToString.Contains("Completed") And Not dgv.Rows(i).Cells("status").Value.ToString.Contains("Failed") Then
@@ -334,9 +340,9 @@ Partial Public Class WoodstockBatchRuns
         gbThreadsRunning = False
 
         ' The timer is stopped only after the pools are cleared, and the final message reuses the
-        ' timer's last label text.
+        ' timer's last label text (none before its first tick).
         RTimer_thread.Abort()
-        ssMainLabel.Text = "Ready...(Last Process Finished Successfully - Runtime:" & ssMainLabel.Text.Split(">")(1)
+        ssMainLabel.Text = "Ready...(Last Process Finished Successfully - Runtime:" & (ssMainLabel.Text & ">").Split(">")(1)
         Application.DoEvents()
         Application.DoEvents()
 

@@ -35,15 +35,13 @@ Partial Public Class WoodstockBatchRuns
                     'Modify the Pri File to Point to ThIs gra file
                     lsPriFileTxt = File.ReadAllText(lsPriFile)
                     ' Every occurrence of "<model>.gra" in the .pri is pointed at this section's
-                    ' file, and it is swapped back after the run. The two Replace calls must stay
-                    ' mirrored so the .pri ends as it began.
-                    lsPriFileTxt = lsPriFileTxt.Replace(lsGraFileTemp, lsGraFile)
-                    File.WriteAllText(lsPriFile, lsPriFileTxt)
+                    ' file. The .pri and .run texts read here are written back after the run, so
+                    ' both end as they began.
+                    File.WriteAllText(lsPriFile, lsPriFileTxt.Replace(lsGraFileTemp, lsGraFile))
 
                     'Modify the Run File to turn off -Reports On
                     lsRunFileTxt = File.ReadAllText(lsRunFile)
-                    lsRunFileTxt = lsRunFileTxt.Replace("*REPORTS ON", "*REPORTS OFF")
-                    File.WriteAllText(lsRunFile, lsRunFileTxt)
+                    File.WriteAllText(lsRunFile, lsRunFileTxt.Replace("*REPORTS ON", "*REPORTS OFF"))
 
                     'building/compiling Build the model
                     s1 = New ProcessStartInfo(pWkPath)
@@ -53,6 +51,8 @@ Partial Public Class WoodstockBatchRuns
                     s1.Arguments = """" & iModelDir & "\" & iModelName & ".pri"" " & IIf(iScenarioName = Nothing, "", " /s """ & iScenarioName & """") & " /buildcompiled "
                     p = New Process
                     p.StartInfo = s1
+                    ' A run that fails still has the files restored below before it is returned.
+                    Dim lexRunFail As Exception = Nothing
                     Try
                         p.Start()
                         gaProcessPool.Add(p)
@@ -88,22 +88,19 @@ Partial Public Class WoodstockBatchRuns
                         Catch
                         End Try
                         gaProcessPool.Remove(p)
-                        Return ex
+                        lexRunFail = ex
                     End Try
 
                     'Modify the Run File to turn -Reports On again
-                    lsRunFileTxt = File.ReadAllText(lsRunFile)
-                    lsRunFileTxt = lsRunFileTxt.Replace("*REPORTS OFF", "*REPORTS ON")
                     File.WriteAllText(lsRunFile, lsRunFileTxt)
 
                     'Modify the Pri File to Point back to the original gra file
-                    lsPriFileTxt = File.ReadAllText(lsPriFile)
-                    lsPriFileTxt = lsPriFileTxt.Replace(lsGraFile, lsGraFileTemp)
                     File.WriteAllText(lsPriFile, lsPriFileTxt)
 
                     If File.Exists(lsCopyTo) = True Then
                         File.Delete(lsCopyTo)
                     End If
+                    If lexRunFail IsNot Nothing Then Return lexRunFail
                 Next ' lsGraFilePath in lsGraFilePaths
             End If 'lsGraFilePaths.Length > 0
         End If   'Directory.Exists(lsGraDirPath) = True
@@ -535,11 +532,9 @@ Partial Public Class WoodstockBatchRuns
 
         For Each lsFile As String In Directory.GetFiles(iDir, "*.*", SearchOption.TopDirectoryOnly)
             For Each Item As String In laExtension
-                ' Matching is by substring, not exact name. A file of another model whose name
-                ' contains this one, such as "xmodel.mps" for model "model", is deleted too. A
-                ' file that matches several items is only deleted once, because File.Delete on a
-                ' file that is already gone does not throw.
-                If IO.Path.GetFileName(lsFile).ToLower.Contains(Item) Then File.Delete(lsFile)
+                ' Matching is by whole name, so a file of another model whose name contains this
+                ' one, such as "xmodel.mps" for model "model", is kept.
+                If IO.Path.GetFileName(lsFile).ToLower = Item Then File.Delete(lsFile)
             Next
         Next
 
@@ -610,9 +605,8 @@ Partial Public Class WoodstockBatchRuns
     Private Function fGetMskParameterFileLines() As String()
         Dim laPfContent As New List(Of String)
         For Each row As DataGridViewRow In dgvMsk.Rows
-            ' Only checked codes starting with "MSK_" are written, in that exact case. A code
-            ' shorter than four characters makes Substring throw.
-            If row.Cells("mChk").Value = True And row.Cells("mParaCode").Value.ToString.Trim.Substring(0, 4) = "MSK_" Then
+            ' Only checked codes starting with "MSK_" are written, in that exact case.
+            If row.Cells("mChk").Value = True AndAlso row.Cells("mParaCode").Value.ToString.Trim.StartsWith("MSK_") Then
                 If laPfContent.Count = 0 Then
                     laPfContent.Add("BEGIN MOSEK")
                     laPfContent.Add("    %Created by " & Now.ToShortDateString & " - " & Now.ToShortTimeString)

@@ -21,15 +21,15 @@ Partial Public Class WoodstockBatchRuns
         For Each l1 In iP1
             ' Prefixes and keys are compared trimmed and lower-cased, so MSK_ and msk_ both
             ' qualify, but the line is stored with its original text.
-            If l1.Trim.ToLower.Substring(0, 4) = "msk_" Then lResultsList.Add(l1)
+            If l1.Trim.ToLower.StartsWith("msk_") Then lResultsList.Add(l1)
         Next
         For Each l2 In iP2
-            If l2.Trim.ToLower.Substring(0, 4) = "msk_" Then
+            If l2.Trim.ToLower.StartsWith("msk_") Then
                 Dim l2p1 As String = l2.Trim.ToLower.Split(" ")(0).Trim
-                Dim l2p2 As String = l2.Trim.ToLower.Split(" ")(1).Trim
+                Dim l2p2 As String = (l2.Trim.ToLower & " ").Split(" ")(1).Trim
                 Dim lFound As Boolean = False
                 For Each l1 In iP1
-                    If l1.Trim.ToLower.Substring(0, 4) = "msk_" Then
+                    If l1.Trim.ToLower.StartsWith("msk_") Then
                         Dim l1p1 As String = l1.Trim.ToLower.Split(" ")(0).Trim
                         If l1p1 = l2p1 Then lFound = True
                         If l1p1.Contains("num_threads") And l2p1.Contains("num_threads") Then lFound = True
@@ -152,7 +152,7 @@ Partial Public Class WoodstockBatchRuns
 
     Private Sub dgv_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgv.CellMouseDown
         'row selection toggle
-        If e.Button = Windows.Forms.MouseButtons.Right Then dgv.CurrentCell = dgv(e.ColumnIndex, e.RowIndex)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then dgv.CurrentCell = dgv(e.ColumnIndex, e.RowIndex)
         ' A left click on column 0 of an already selected row records the whole selection for
         ' dgv_CellContentClick. Any other left click empties that list.
         If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -191,7 +191,7 @@ Partial Public Class WoodstockBatchRuns
     End Sub
 
     Private Sub cmsDgv_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmsDgv.Opening
-        If dgv.CurrentRow.Index < 0 Then e.Cancel = True : Exit Sub
+        If dgv.CurrentRow Is Nothing OrElse dgv.CurrentRow.Index < 0 Then e.Cancel = True : Exit Sub
 
         tsmiDgvOpenModelWithWoodstock.Image = Icon.ExtractAssociatedIcon(ppWkePath).ToBitmap
         tsmiDgvOpenModelScenarioWithWoodstock.Image = Icon.ExtractAssociatedIcon(ppWkePath).ToBitmap

@@ -33,64 +33,64 @@ Partial Public Class WoodstockBatchRuns
             ' The export type of each column is kept by index, because the insert loop below uses
             ' it to decide how each value is written.
             Dim dbF(dt.Columns.Count - 1) As String
-            '   Create the Hempath DBF heading if it does not exist
+            '   Create the Hempath DBF heading if it does not exist (the column types serve appending too)
+            For i As Integer = 0 To dt.Columns.Count - 1
+                If dt.Columns(i).DataType Is System.Type.GetType("System.String") Then
+                    ' The width is the longest value plus one. For example, a longest value of
+                    ' "Pine" (4 characters) gives char(5), and a table with no rows gives
+                    ' char(1).
+                    dbF(i) = "char(" & StringColWidth(dt, dt.Columns(i)).ToString.Trim & ")"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int16") Then
+                    dbF(i) = "numeric(18,0)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int32") Then
+                    dbF(i) = "numeric(18,0)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int64") Then
+                    dbF(i) = "numeric(18,0)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Single") Then
+                    dbF(i) = "numeric(18,6)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Double") Then
+                    dbF(i) = "numeric(18,6)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Decimal") Then
+                    dbF(i) = "numeric(18,6)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Boolean") Then
+                    dbF(i) = "logical"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Byte") Then
+                    dbF(i) = "char(1)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Char") Then
+                    dbF(i) = "char(1)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.DateTime") Then
+                    dbF(i) = "date"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.SByte") Then
+                    dbF(i) = "char(1)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.TimeSpan") Then
+                    dbF(i) = "date"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt16") Then
+                    dbF(i) = "numeric(18,0)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt32") Then
+                    dbF(i) = "numeric(18,0)"
+                ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt64") Then
+                    dbF(i) = "numeric(18,0)"
+                End If
+                Dim dbName As String = dt.Columns(i).ColumnName
+                '   Truncate column name for dbf format
+                If dbName.Length > 10 Then dbName = dbName.Substring(0, 10)
+                '   For column names that clash with a reserved word append a '1', otherwise the first free two digit number
+                If lReserved1.Contains("," & dbName) Then dbName &= "1"
+                If lReserved1.Contains("," & dbName) Then
+                    ' The name is cut to 8 characters so that the two-digit suffix still fits
+                    ' in the 10-character limit.
+                    If dbName.Length > 8 Then dbName = dbName.Substring(0, 8)
+                    Dim dbCnt As Integer = 1
+                    ' Checks the field list built so far and takes the lowest suffix from 01
+                    ' upward that is not already in it.
+                    Do While dbV.Contains(dbName & Format(dbCnt, "00"))
+                        dbCnt += 1
+                    Loop
+                    dbName &= Format(dbCnt, "00")
+                End If
+                dbV += IIf(i = 0, "", ",") + dbName + IIf(lReserved1.Contains("," & dbName), "1", "") + " " + dbF(i)
+            Next
             If Not Append Then
-                For i As Integer = 0 To dt.Columns.Count - 1
-                    If dt.Columns(i).DataType Is System.Type.GetType("System.String") Then
-                        ' The width is the longest value plus one. For example, a longest value of
-                        ' "Pine" (4 characters) gives char(5), and a table with no rows gives
-                        ' char(1).
-                        dbF(i) = "char(" & StringColWidth(dt, dt.Columns(i)).ToString.Trim & ")"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int16") Then
-                        dbF(i) = "numeric(18,0)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int32") Then
-                        dbF(i) = "numeric(18,0)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Int64") Then
-                        dbF(i) = "numeric(18,0)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Single") Then
-                        dbF(i) = "numeric(18,6)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Double") Then
-                        dbF(i) = "numeric(18,6)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Decimal") Then
-                        dbF(i) = "numeric(18,6)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Boolean") Then
-                        dbF(i) = "logical"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Byte") Then
-                        dbF(i) = "char(1)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.Char") Then
-                        dbF(i) = "char(1)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.DateTime") Then
-                        dbF(i) = "date"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.SByte") Then
-                        dbF(i) = "char(1)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.TimeSpan") Then
-                        dbF(i) = "date"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt16") Then
-                        dbF(i) = "numeric(18,0)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt32") Then
-                        dbF(i) = "numeric(18,0)"
-                    ElseIf dt.Columns(i).DataType Is System.Type.GetType("System.UInt64") Then
-                        dbF(i) = "numeric(18,0)"
-                    End If
-                    Dim dbName As String = dt.Columns(i).ColumnName
-                    '   Truncate column name for dbf format
-                    If dbName.Length > 10 Then dbName = dbName.Substring(0, 10)
-                    '   For column names that clash with a reserved word append a '1', otherwise the first free two digit number
-                    If lReserved1.Contains("," & dbName) Then dbName &= "1"
-                    If lReserved1.Contains("," & dbName) Then
-                        ' The name is cut to 8 characters so that the two-digit suffix still fits
-                        ' in the 10-character limit.
-                        If dbName.Length > 8 Then dbName = dbName.Substring(0, 8)
-                        Dim dbCnt As Integer = 1
-                        ' Checks the field list built so far and takes the lowest suffix from 01
-                        ' upward that is not already in it.
-                        Do While dbV.Contains(dbName & Format(dbCnt, "00"))
-                            dbCnt += 1
-                        Loop
-                        dbName &= Format(dbCnt, "00")
-                    End If
-                    dbV += IIf(i = 0, "", ",") + dbName + IIf(lReserved1.Contains("," & dbName), "1", "") + " " + dbF(i)
-                Next
                 ' The table name is the file name with its extension, in the folder given as Data
                 ' Source.
                 dbCmd = New OleDbCommand("Create Table " & IO.Path.GetFileName(DbfName) & " (" & dbV & ")", dbConn)
@@ -124,7 +124,7 @@ Partial Public Class WoodstockBatchRuns
             ' failures are returned rather than thrown.
             Return Nothing 'All ok
         Catch ex As System.Exception
-            dbConn.Close()
+            If dbConn IsNot Nothing Then dbConn.Close()
             Return ex
         End Try
     End Function
@@ -213,7 +213,7 @@ Partial Public Class WoodstockBatchRuns
                         If iLine.Contains("[Mosek]") Then
                             ' This expects the Path line directly after [Mosek] and the ProgName
                             ' line directly after that.
-                            If psWkIniLines(lineIdx + 1).Contains("Path") And psWkIniLines(lineIdx + 2).Contains("ProgName") Then
+                            If lineIdx + 2 < psWkIniLines.Length AndAlso psWkIniLines(lineIdx + 1).Contains("Path") And psWkIniLines(lineIdx + 2).Contains("ProgName") Then
                                 ' The two values are joined with nothing in between.
                                 ' "Path=C:\Mosek\" and "ProgName=mosek.exe" give
                                 ' C:\Mosek\mosek.exe. Split keeps only the text between the first
@@ -267,7 +267,7 @@ Partial Public Class WoodstockBatchRuns
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
                             ' Only the five lines after [General] are searched for the key.
-                            For m As Integer = 1 To 5
+                            For m As Integer = 1 To Math.Min(5, psWkeIniLines.Length - 1 - lineIdx)
                                 ' The key is matched in lower case including its "=", so this does
                                 ' not match the pathtowoodstock2015= line.
                                 If psWkeIniLines(lineIdx + m).ToLower.Contains("pathtowoodstock=") Then
@@ -288,7 +288,7 @@ Partial Public Class WoodstockBatchRuns
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
-                            For m As Integer = 1 To 5
+                            For m As Integer = 1 To Math.Min(5, psWkeIniLines.Length - 1 - lineIdx)
                                 If psWkeIniLines(lineIdx + m).ToLower.Contains("pathtowoodstock=") Then
                                     ' The line is rewritten with the key in lower case, and the
                                     ' whole file is saved at once. If the key is not found,
@@ -311,7 +311,7 @@ Partial Public Class WoodstockBatchRuns
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
-                            For m As Integer = 1 To 5
+                            For m As Integer = 1 To Math.Min(5, psWkeIniLines.Length - 1 - lineIdx)
                                 If psWkeIniLines(lineIdx + m).ToLower.Contains("pathtowoodstock2015=") Then
                                     Return psWkeIniLines(lineIdx + m).Split("=")(1)
                                 End If
@@ -330,7 +330,7 @@ Partial Public Class WoodstockBatchRuns
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
-                            For m As Integer = 1 To 5
+                            For m As Integer = 1 To Math.Min(5, psWkeIniLines.Length - 1 - lineIdx)
                                 If psWkeIniLines(lineIdx + m).ToLower.Contains("pathtowoodstock2015=") Then
                                     ' This works the same way as the pathtowoodstock setter: the
                                     ' key is written in lower case, the file is saved at once, and

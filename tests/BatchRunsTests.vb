@@ -105,10 +105,31 @@ Public Class BatchRunsTests
     End Sub
 
     <Test>
+    Public Sub B2_StartWithNoRowCheckedEnds()
+        Dim b = fOpenBatch()
+        b.tsbnSetAllOff.PerformClick()
+        sRunBatch(b)
+        Assert.That(b.ssMainLabel.Text, Does.StartWith("Ready...(Last Process Finished Successfully"))
+    End Sub
+
+    <Test>
+    Public Sub B2_ARunThatStallsIsStoppedAndFails()
+        File.WriteAllText(pWk & "/wk32.exe", "#!/bin/sh" & vbLf & "exec sleep 60" & vbLf)
+        Process.Start("chmod", "+x " & pWk & "/wk32.exe").WaitForExit()
+        Dim b = fOpenBatch()
+        b.ckBuild.Checked = False
+        b.ckSolve.Checked = False
+        sCheckOnly(b, "blue/")
+        sRunBatch(b)
+        Assert.That(b.dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("model").Value = "blue").Cells("status").Value, Does.StartWith("Failed!!!!").And.Contain("RunFail[No CPU time used"))
+    End Sub
+
+    <Test>
     Public Sub B2_PreAndPostProcessingOfTheModelFiles()
         File.WriteAllText(pDir & "/blue/blue.run", "*GRAPHICS  ON" & vbCrLf)
         File.WriteAllText(pDir & "/blue/blue.con", "CLFMdll DALDEVEL64.dll ; model dll" & vbCrLf & "CLFMdll DALDEVEL64.dll" & vbCrLf)
         File.WriteAllText(pDir & "/blue/mosek.par", "BEGIN MOSEK" & vbCrLf & "    MSK_IPAR_LOG 1" & vbCrLf & "END MOSEK" & vbCrLf)
+        File.WriteAllText(pDir & "/blue/navyblue.mps", "")
         Dim b = fOpenBatch()
         sCheckOnly(b, "blue/")
         b.ckGraphicsOff.Checked = True
@@ -120,6 +141,16 @@ Public Class BatchRunsTests
         Assert.AreEqual("Output,Period 1", File.ReadAllLines(pDir & "/blue/Condition.csv")(0), "Condition.csv loses its quotes")
         Assert.IsFalse(File.Exists(pDir & "/blue/blue.mps") Or File.Exists(pDir & "/blue/blue.prt"), "Clean-up MPS Files")
         Assert.IsFalse(File.Exists(pDir & "/blue/StartTime.txt") Or File.Exists(pDir & "/blue/StopTime.txt"), "the solve times go with them")
+        Assert.IsTrue(File.Exists(pDir & "/blue/navyblue.mps"), "another model's file is kept")
+        ' No Mosek parameter checked (one row with a short code), and no .run file
+        For Each r As DataGridViewRow In b.dgvMsk.Rows
+            r.Cells("mChk").Value = False
+        Next
+        b.dgvMsk.Rows.Add(False, "X", "X", "1")
+        File.Delete(pDir & "/blue/blue.run")
+        sRunBatch(b)
+        Assert.That(fStatus(b), Has.Member("blue/:Completed...."))
+        Assert.AreEqual({"BEGIN MOSEK", "    MSK_IPAR_LOG 1", "END MOSEK"}, File.ReadAllLines(pDir & "/blue/mosek.par"), "the model's own mosek.par is kept")
     End Sub
 
     <Test>
@@ -130,7 +161,7 @@ Public Class BatchRunsTests
         File.WriteAllLines(pDir & "/Scenarios/a_x/MINIMUMHARVESTLEVELSTARGETS.csv", {"""OCUTAGE"",""d"",45,50,55,0", """OMINVOL"",""d"",1234.4,0"})
         File.WriteAllLines(pDir & "/Scenarios/b_x/red._opt", {" oCut IN(1,2,3)|OCUTAGE|*List|[CUF]|old", " oVol >= 1|OMINVOL|1|[CLFMWFMT_UpdateFlag]", "; oVol|OMINVOL|1|[CUF]"})
         File.WriteAllLines(pDir & "/Scenarios/b_x/MINIMUMHARVESTLEVELSTARGETS.csv", {"""OSPC"",""d"",100,200,0", """OUNIT"",""d"",10,40,0"})
-        File.WriteAllLines(pDir & "/Scenarios/c_x/red._opt", {" oCut IN(9,9)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]"})
+        File.WriteAllLines(pDir & "/Scenarios/c_x/red._opt", {" oCut IN(9,9)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]", " oCut2 IN(9,9)|MosAdjV2,ONONE,OUNIT,2|*List|[CUF]"})
         Dim b = fOpenBatch()
         b.ckSolve.Checked = False
         b.ckRun.Checked = False
@@ -140,8 +171,10 @@ Public Class BatchRunsTests
         Assert.That(bOpt(0), Does.StartWith(" oCut IN(45,50,55)|OCUTAGE|*List|[CUF]|"))
         Assert.That(bOpt(1), Does.StartWith(" oVol >= 001,234|OMINVOL|001,234|[CUF]|"))
         Assert.AreEqual("; oVol|OMINVOL|1|[CUF]", bOpt(2), "commented lines are left")
-        ' ratios 2*10/100 and 2*40/200 sum to 0.6, averaged over 20 periods 0.03, so the ages become 97 and 194
-        Assert.That(File.ReadAllLines(pDir & "/Scenarios/c_x/red._opt")(0), Does.StartWith(" oCut IN(97,194)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]|").And.EndWith("|0.03"))
+        ' ratios 2*10/100 and 2*40/200 sum to 0.6, averaged over the 2 columns 0.3, so the ages become 70 and 140
+        Dim cOpt = File.ReadAllLines(pDir & "/Scenarios/c_x/red._opt")
+        Assert.That(cOpt(0), Does.StartWith(" oCut IN(70,140)|MosAdjV2,OSPC,OUNIT,2|*List|[CUF]|").And.EndWith("|0.30"))
+        Assert.That(cOpt(1), Does.StartWith(" oCut2 IN(9,9)|"), "no csv row of the species: the ages are kept")
     End Sub
 
     <Test>
@@ -167,9 +200,10 @@ Public Class BatchRunsTests
     Public Sub B4_SeqEbmGoalReportIsWrittenBesideTheScenarioSchedule()
         Dim b = fOpenBatch()
         b.ckWkEnableSeqEbmGoalReport.Checked = True
-        sCheckOnly(b, "red/s1")
+        sCheckOnly(b, "red/s1", "blue/")
         sRunBatch(b)
         Assert.AreEqual({"Line,Constraint", "3,""oArea = 8"""}, File.ReadAllLines(pDir & "/Scenarios/s1/red_goals.csv"))
+        Assert.IsTrue(File.Exists(pDir & "/blue/blue_goals.csv"), "a model run's schedule is in the model folder")
     End Sub
 
     <Test>
@@ -258,7 +292,15 @@ Public Class BatchRunsTests
         b.cmsDgv.Show(b.dgv, New Drawing.Point(10, 10))
         Assert.IsTrue(b.tsmiDgvOpenModelScenarioInExplorer.Visible)
         b.cmsDgv.Close()
+        Dim mouseDown = b.GetType.GetMethod("dgv_CellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        mouseDown.Invoke(b, {b.dgv, New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))})
+        Assert.AreEqual("s1", b.dgv.CurrentRow.Cells("scenario").Value, "a right click on the header keeps the row")
+        b.dgv.CurrentCell = Nothing
+        b.cmsDgv.Show(b.dgv, New Drawing.Point(10, 10))
+        Assert.IsFalse(b.cmsDgv.Visible, "no current row, no menu")
+        b.dgv.CurrentCell = b.dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("scenario").Value = "s1").Cells("model")
         b.tsmiDgvOpenModelScenarioInExplorer.PerformClick()
+        fStandIns(1) ' one at a time: two stand-ins appending to their log at once can lose a line
         b.tsmiDgvOpenModelScenarioWithWoodstock.PerformClick()
         Dim opened = fStandIns(2)
         Assert.That(opened, Has.Some.EqualTo("explorer-window " & pDir & "\Scenarios\s1"))
