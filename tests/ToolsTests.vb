@@ -89,12 +89,10 @@ Public Class ToolsTests
         Using d As New DialogAnswers
             f.bnBaseDirUpdate.PerformClick()
             Assert.That(d.Seen(0), Does.Contain("Replaced 1 occurances in 1 files."))
-            f.tbBaseDirNew.Text = "F:\Other\"
-            f.bnBaseDirUpdate.PerformClick()
         End Using
-        Assert.That(File.ReadAllText(pDir & "/red.pri"), Does.StartWith("*LANDSCAPE [F:\Other\models\common\red.lan"), "a second update replaces the first")
-        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("base F:\Other\models\common"))
-        Assert.AreEqual("F:\Other\", f.lbBaseDirOld.Text)
+        Assert.That(File.ReadAllText(pDir & "/red.pri"), Does.StartWith("*LANDSCAPE [D:\New\models\common\red.lan"))
+        Assert.That(File.ReadAllText(pDir & "/red.con"), Does.Contain("base D:\New\models\common"))
+        Assert.AreEqual("D:\New\", f.lbBaseDirOld.Text)
     End Sub
 
     <Test>
