@@ -249,9 +249,9 @@ Partial Public Class WoodstockBatchRuns
         bnRunWk.Text = "StartProcessing"
         dgv.Columns("chk").ReadOnly = False
         gbThreadsRunning = False
-        ' The text after the first ">" in the current status is carried over. If the status
-        ' contains no ">", index (1) throws.
-        ssMainLabel.Text = "Ready...(Last Process Aborted by User - Runtime:" & ssMainLabel.Text.Split(">")(1)
+        ' The text after the first ">" in the current status is carried over (none before the
+        ' timer's first tick).
+        ssMainLabel.Text = "Ready...(Last Process Aborted by User - Runtime:" & (ssMainLabel.Text & ">").Split(">")(1)
         Application.DoEvents()
         gnThreadCnt = 0
     End Sub
