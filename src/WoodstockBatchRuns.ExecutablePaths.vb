@@ -6,8 +6,7 @@ Imports Microsoft.SqlServer.Management.Smo
 Imports Microsoft.SqlServer.Management.Common
 Imports System.IO
 Imports System.IO.Path
-Imports SeqFileParser
-Imports ExtensionMethods
+Imports ParseSEQFileGoals
 
 
 
