@@ -3,39 +3,38 @@ Partial Public Class WoodstockBatchRuns
 
     Private Sub sStartWkRun(ByVal iModelDir As String, ByVal iModelName As String, ByVal iScenarioName As String, ByVal iRowIdx As Integer)
 
-        'US102000050
-        Dim oProc As New Process      'US102000069
-        Dim oTimerClass As processTimerClass = Nothing      'US102000050
-        Dim oWkProc As System.Threading.Thread      'US102000050
-        Dim msgFile As String                       'US1080205
-        Dim xChged As Boolean                       'US1080205
+        Dim oProc As New Process
+        Dim oTimerClass As processTimerClass = Nothing
+        Dim oTimerThread As System.Threading.Thread
+        Dim mskParFile As String
+        Dim bModelMskParKept As Boolean
         ' Once set, every later build, solve and run step is skipped, and the row is shown as
         ' failed.
         Dim bReportFailure As Boolean = False
         Dim sMsg As String = ""
         ' Set only when a timed-out solve was retried with the basis option off. It drives the
         ' small-area cleanup and the retry status.
-        Dim bSolveTimedOutRetry As Boolean = False      'US1116415
+        Dim bSolveTimedOutRetry As Boolean = False
 
         ' The condition is always true. The block only names a section.
-        If "StartTimerThread".Length > 0 Then      'US102000050
+        If "StartTimerThread".Length > 0 Then
             oTimerClass = New processTimerClass
-            oTimerClass.rowIdx = iRowIdx        'US102000050
-            oTimerClass.rType = "wkRun"         'US102000050
-            oTimerClass.StartDelegate = AddressOf processTimer      'US102000050
-            oWkProc = New System.Threading.Thread(AddressOf oTimerClass.StartProcessTimer)      'US102000050
-            oWkProc.Name = "wkTimer_" & System.DateTime.Now.ToString    'US102000050
-            oWkProc.IsBackground = True     'US102000050
-            oWkProc.Start() 'US102000050
+            oTimerClass.rowIdx = iRowIdx
+            oTimerClass.rType = "wkRun"
+            oTimerClass.StartDelegate = AddressOf processTimer
+            oTimerThread = New System.Threading.Thread(AddressOf oTimerClass.StartProcessTimer)
+            oTimerThread.Name = "wkTimer_" & System.DateTime.Now.ToString
+            oTimerThread.IsBackground = True
+            oTimerThread.Start()
             ' The timer thread is tracked in gaThreadPool and is aborted near the end of this
             ' method.
-            gaThreadPool.Add(oWkProc)       'US102000050
-        End If      'US102000050
+            gaThreadPool.Add(oTimerThread)
+        End If
 
         Try
             ' The condition is always true. The block only names a section.
-            If "InputRequiredFromPreviousPairedRun".Length > 0 Then     'US1066496
-                'US2746769 If the scenario name has "b_", update the "b_" ._opt file with the values found in the
+            If "InputRequiredFromPreviousPairedRun".Length > 0 Then
+                'If the scenario name has "b_", update the "b_" ._opt file with the values found in the
                 'MINIMUMHARVESTLEVELSTARGETS.csv file of the matching "a_" scenario.
                 'Only lines flagged with [CLFMWFMT_UpdateFlag] or [CUF] are updated; commented out lines are skipped.
 
@@ -44,33 +43,33 @@ Partial Public Class WoodstockBatchRuns
                     Dim iAScenarioName As String = iScenarioName.Replace("b_", "a_")
                     Dim iAModelDir As String = iModelDir & "\\Scenarios\" & iAScenarioName
                     Dim iBModelDir As String = iModelDir & "\\Scenarios\" & iScenarioName
-                    Dim iAOptFile As String = iAModelDir & "\" & iModelName & "._opt"   'US2746769
-                    Dim iBOptFile As String = iBModelDir & "\" & iModelName & "._opt"   'US2746769
+                    Dim iAOptFile As String = iAModelDir & "\" & iModelName & "._opt"
+                    Dim iBOptFile As String = iBModelDir & "\" & iModelName & "._opt"
                     Dim iAMinHarvLwrInCsvFile As String = iAModelDir & "\MINIMUMHARVESTLEVELSTARGETS.csv"
 
                     If System.IO.File.Exists(iAMinHarvLwrInCsvFile) Then
                         Dim aMinHarvLwrInCsvFileLines() As String = System.IO.File.ReadAllLines(iAMinHarvLwrInCsvFile)
                         If Not aMinHarvLwrInCsvFileLines Is Nothing Then
                             If aMinHarvLwrInCsvFileLines.Length > 0 Then
-                                'US2746769 update the "b_" cut ages to take into account the results of the "a_" run.
-                                If System.IO.File.Exists(iBOptFile) Then    'US2746769
-                                    Dim iBOptFileLines() As String = System.IO.File.ReadAllLines(iBOptFile) 'US2746769
+                                'update the "b_" cut ages to take into account the results of the "a_" run.
+                                If System.IO.File.Exists(iBOptFile) Then
+                                    Dim iBOptFileLines() As String = System.IO.File.ReadAllLines(iBOptFile)
                                     If Not iBOptFileLines Is Nothing And iBOptFileLines.Length > 0 Then
-                                        Dim bLineCnt1 As Integer = iBOptFileLines.Length - 1        'US2746769
-                                        For bLineItmOdx1 As Integer = 0 To bLineCnt1        'US2746769
-                                            Dim bOptLine As String = iBOptFileLines(bLineItmOdx1).TrimEnd()        'US2746769
+                                        Dim bLineCnt1 As Integer = iBOptFileLines.Length - 1
+                                        For bLineItmOdx1 As Integer = 0 To bLineCnt1
+                                            Dim bOptLine As String = iBOptFileLines(bLineItmOdx1).TrimEnd()
                                             If bOptLine.Contains("|[CLFMWFMT_UpdateFlag]") Or bOptLine.Contains("|[CUF]") Then
                                                 ' The trimmed line cannot be empty here because it
                                                 ' holds the marker. Lines starting with ";" are left
                                                 ' unchanged.
-                                                If bOptLine.Trim().Substring(0, 1) <> ";" Then       'US2746769 do not process commented out lines
+                                                If bOptLine.Trim().Substring(0, 1) <> ";" Then       'do not process commented out lines
                                                     ' The expected layout is text|name|value|marker|...,
                                                     ' split on "|".
-                                                    Dim bVaribleName As String = bOptLine.Split("|")(1)     'US2746769
-                                                    Dim bVaribleValue As String = bOptLine.Split("|")(2)        'US2746769
-                                                    Dim bListFlg As Boolean = IIf(bVaribleValue.ToLower() = "*list", True, False)   'US2746769
+                                                    Dim bVaribleName As String = bOptLine.Split("|")(1)
+                                                    Dim bVaribleValue As String = bOptLine.Split("|")(2)
+                                                    Dim bListFlg As Boolean = IIf(bVaribleValue.ToLower() = "*list", True, False)
 
-                                                    'US2746769 find the line of the "a_" csv file named by the variable and copy its values to the "b_" ._opt file line.
+                                                    'find the line of the "a_" csv file named by the variable and copy its values to the "b_" ._opt file line.
                                                     Dim aOptPeriod1List() As String
                                                     For Each aLineItem As String In aMinHarvLwrInCsvFileLines
                                                         ' The match is a case-insensitive substring test,
@@ -79,8 +78,8 @@ Partial Public Class WoodstockBatchRuns
                                                         ' row's name matches that row.
                                                         If aLineItem.ToUpper.Contains(bVaribleName.ToUpper) Then
                                                             aOptPeriod1List = pCSV.SplitWithQualifiers(aLineItem, ",", """", False)
-                                                            Dim cutLowerAgeLimit1 As String = ""        'US2746769
-                                                            If bListFlg Then     'US2746769 If value type is "*List", then take more than one value from the line, create a list
+                                                            Dim cutLowerAgeLimit1 As String = ""
+                                                            If bListFlg Then     'If value type is "*List", then take more than one value from the line, create a list
                                                                 ' The first two fields and the last field are left
                                                                 ' out, and each value is rounded to a whole number
                                                                 ' by "#0".
@@ -116,7 +115,7 @@ Partial Public Class WoodstockBatchRuns
                                             End If  'contains [CLFMWFMT_UpdateFlag]
                                         Next
                                         ' The whole file is rewritten even when no line changed.
-                                        System.IO.File.WriteAllLines(iBOptFile, iBOptFileLines) 'US2746769
+                                        System.IO.File.WriteAllLines(iBOptFile, iBOptFileLines)
                                     End If  'optFile length > 0
                                 End If  'end Opt File exist
                             End If  'minHarvLwrInFileLines length
@@ -124,18 +123,16 @@ Partial Public Class WoodstockBatchRuns
                     End If  'system.io.file.exists(minHarvLwrInFile)
                 End If  'b_scenario and build
 
-                'US2746769 if the Scenario is "c_" and ckBuild is enabled, then update the "c_" ._opt file based on the results of the "b_" run.
+                'if the Scenario is "c_" and ckBuild is enabled, then update the "c_" ._opt file based on the results of the "b_" run.
                 If iScenarioName.Contains("c_") And ckBuild.Checked Then
-                    'Get the "b_" scenario directory path and file paths of .opt files for both "b_" and "c_" runs.
-                    Dim iBModelDir As String = iModelDir & "\\Scenarios\" & iScenarioName
-                    ' String.Replace changes every "c_" in the name, not just the prefix. In this
-                    ' block iBModelDir holds the c_ scenario folder and iCModelDir holds the b_ one. A
-                    ' name that contains both "b_" and "c_" goes through both update blocks.
+                    'Get the "b_" scenario directory path and the file path of the "c_" ._opt file.
+                    Dim iCModelDir As String = iModelDir & "\\Scenarios\" & iScenarioName
+                    ' String.Replace changes every "c_" in the name, not just the prefix. A name that
+                    ' contains both "b_" and "c_" goes through both update blocks.
                     Dim iBScenarioName As String = iScenarioName.Replace("c_", "b_")
-                    Dim iCModelDir As String = iModelDir & "\\Scenarios\" & iBScenarioName
-                    Dim iBOptFile As String = iCModelDir & "\" & iModelName & "._opt"
-                    Dim iCOptFile As String = iBModelDir & "\" & iModelName & "._opt"
-                    Dim iBMinHarvLwrInCsvFile As String = iCModelDir & "\MINIMUMHARVESTLEVELSTARGETS.csv"
+                    Dim iBModelDir As String = iModelDir & "\\Scenarios\" & iBScenarioName
+                    Dim iCOptFile As String = iCModelDir & "\" & iModelName & "._opt"
+                    Dim iBMinHarvLwrInCsvFile As String = iBModelDir & "\MINIMUMHARVESTLEVELSTARGETS.csv"
 
                     'There are two types of updates:
                     '1: "MosAdjV2" lines: the cut ages are adjusted by the average ratio of the two named lines of the "b_" csv file.
@@ -145,26 +142,26 @@ Partial Public Class WoodstockBatchRuns
                         Dim bMinHarvLwrInCsvFileLines() As String = System.IO.File.ReadAllLines(iBMinHarvLwrInCsvFile)
                         If Not bMinHarvLwrInCsvFileLines Is Nothing AndAlso bMinHarvLwrInCsvFileLines.Length > 0 Then
                             If System.IO.File.Exists(iCOptFile) Then
-                                Dim iBOptFileLines() As String = System.IO.File.ReadAllLines(iCOptFile)
-                                If Not iBOptFileLines Is Nothing And iBOptFileLines.Length > 0 Then
-                                    Dim bLineCnt1 As Integer = iBOptFileLines.Length - 1
-                                    For bLineItmOdx1 As Integer = 0 To bLineCnt1
-                                        Dim bOptLine As String = iBOptFileLines(bLineItmOdx1).TrimEnd()
-                                        If bOptLine.Contains("|[CLFMWFMT_UpdateFlag]") Or bOptLine.Contains("|[CUF]") Then
-                                            If bOptLine.Trim().Substring(0, 1) <> ";" Then       'US2746769 do not process commented out lines
-                                                Dim cVaribleName As String = bOptLine.Split("|")(1)
-                                                Dim cVaribleValue As String = bOptLine.Split("|")(2)
+                                Dim iCOptFileLines() As String = System.IO.File.ReadAllLines(iCOptFile)
+                                If Not iCOptFileLines Is Nothing And iCOptFileLines.Length > 0 Then
+                                    Dim cLineCnt1 As Integer = iCOptFileLines.Length - 1
+                                    For cLineItmOdx1 As Integer = 0 To cLineCnt1
+                                        Dim cOptLine As String = iCOptFileLines(cLineItmOdx1).TrimEnd()
+                                        If cOptLine.Contains("|[CLFMWFMT_UpdateFlag]") Or cOptLine.Contains("|[CUF]") Then
+                                            If cOptLine.Trim().Substring(0, 1) <> ";" Then       'do not process commented out lines
+                                                Dim cVaribleName As String = cOptLine.Split("|")(1)
+                                                Dim cVaribleValue As String = cOptLine.Split("|")(2)
                                                 Dim cListFlg As Boolean = IIf(cVaribleValue.ToLower() = "*list", True, False)
 
-                                                'US2746769 updating "c_" cut ages using "b_" run cut and removal info.
+                                                'updating "c_" cut ages using "b_" run cut and removal info.
                                                 If cVaribleName.Split(",")(0) = "MosAdjV2" Then
                                                     Dim spcStrValue As String = cVaribleName.Split(",")(1)
                                                     Dim unitStrValue As String = cVaribleName.Split(",")(2)
                                                     Dim maxAgeValue As Single = Val(cVaribleName.Split(",")(3))
                                                     Dim bListOfSpcNamvalues() As String = Nothing
-                                                    Dim cListOfSpcNamvalues() As String = Nothing
+                                                    Dim bListOfUnitValues() As String = Nothing
 
-                                                    'US2746769 find the lines in the "b_ run" MINIMUMHARVESTLEVELSTARGETS.csv file that hold the values.
+                                                    'find the lines in the "b_ run" MINIMUMHARVESTLEVELSTARGETS.csv file that hold the values.
                                                     Dim maxRemovalvalues(19) As Single
                                                     Dim avgMaxRatio As Single = 0.0
                                                     For Each bLineitem In bMinHarvLwrInCsvFileLines
@@ -174,13 +171,13 @@ Partial Public Class WoodstockBatchRuns
                                                         If bLineitem.ToUpper.Contains(spcStrValue.ToUpper) Then
                                                             bListOfSpcNamvalues = pCSV.SplitWithQualifiers(bLineitem, ",", """", False)
                                                         ElseIf bLineitem.ToUpper.Contains(unitStrValue.ToUpper) Then
-                                                            cListOfSpcNamvalues = pCSV.SplitWithQualifiers(bLineitem, ",", """", False)
+                                                            bListOfUnitValues = pCSV.SplitWithQualifiers(bLineitem, ",", """", False)
                                                         End If
                                                     Next
 
                                                     Dim newCutAgeStr As String = ""
                                                     ' Without both csv rows the cut ages are kept.
-                                                    If cListFlg AndAlso bListOfSpcNamvalues IsNot Nothing AndAlso cListOfSpcNamvalues IsNot Nothing Then
+                                                    If cListFlg AndAlso bListOfSpcNamvalues IsNot Nothing AndAlso bListOfUnitValues IsNot Nothing Then
                                                         ' The column range works out to 2 .. Length-2. The
                                                         ' first two fields and the last field are skipped.
                                                         ' For an 8-field row, that is columns 2 to 6.
@@ -191,7 +188,7 @@ Partial Public Class WoodstockBatchRuns
                                                             ' species row gives Infinity or NaN rather than an
                                                             ' exception, because the division is done in
                                                             ' floating point.
-                                                            maxRemovalvalues(specIdx - 2) = maxAgeValue * Val(cListOfSpcNamvalues(specIdx)) / Val(bListOfSpcNamvalues(specIdx))
+                                                            maxRemovalvalues(specIdx - 2) = maxAgeValue * Val(bListOfUnitValues(specIdx)) / Val(bListOfSpcNamvalues(specIdx))
                                                             avgMaxRatio += maxRemovalvalues(specIdx - 2)
                                                         Next
                                                         ' The average is over the columns used above.
@@ -204,22 +201,22 @@ Partial Public Class WoodstockBatchRuns
                                                             newCutAgeStr += IIf(newCutAgeStr = "", "", ",") + Format(Val(bListOfSpcNamvalues(specIdx)) * (1 - avgMaxRatio), "#0")
                                                         Next
                                                         'update the OPT file value with the new cut age value
-                                                        bOptLine = System.Text.RegularExpressions.Regex.Replace(bOptLine, "IN\(([^)]+)\)", "IN(" & newCutAgeStr & ")")
+                                                        cOptLine = System.Text.RegularExpressions.Regex.Replace(cOptLine, "IN\(([^)]+)\)", "IN(" & newCutAgeStr & ")")
                                                     End If  'listFlag
                                                     ' MosAdjV2 lines that are not "*List" keep their
                                                     ' value, but they still get the tag, the timestamp
                                                     ' and a ratio of 0.00.
-                                                    iBOptFileLines(bLineItmOdx1) = bOptLine.Split("|")(0)
-                                                    iBOptFileLines(bLineItmOdx1) &= "|" & bOptLine.Split("|")(1)
-                                                    iBOptFileLines(bLineItmOdx1) &= "|" & bOptLine.Split("|")(2)
-                                                    iBOptFileLines(bLineItmOdx1) &= "|[CUF]"
-                                                    iBOptFileLines(bLineItmOdx1) &= "|" & Now.ToString("yyMMddHH:mm")
+                                                    iCOptFileLines(cLineItmOdx1) = cOptLine.Split("|")(0)
+                                                    iCOptFileLines(cLineItmOdx1) &= "|" & cOptLine.Split("|")(1)
+                                                    iCOptFileLines(cLineItmOdx1) &= "|" & cOptLine.Split("|")(2)
+                                                    iCOptFileLines(cLineItmOdx1) &= "|[CUF]"
+                                                    iCOptFileLines(cLineItmOdx1) &= "|" & Now.ToString("yyMMddHH:mm")
                                                     ' For MosAdjV2 lines the average ratio is kept as an
                                                     ' extra sixth field.
-                                                    iBOptFileLines(bLineItmOdx1) &= "|" & Format(avgMaxRatio, "#0.00")
-                                                    If iBOptFileLines(bLineItmOdx1).Length > 256 Then iBOptFileLines(bLineItmOdx1) = iBOptFileLines(bLineItmOdx1).Substring(0, 256)
+                                                    iCOptFileLines(cLineItmOdx1) &= "|" & Format(avgMaxRatio, "#0.00")
+                                                    If iCOptFileLines(cLineItmOdx1).Length > 256 Then iCOptFileLines(cLineItmOdx1) = iCOptFileLines(cLineItmOdx1).Substring(0, 256)
                                                 Else
-                                                    'US2746769 copy the values of the line named by the variable from the "b_" csv file
+                                                    'copy the values of the line named by the variable from the "b_" csv file
                                                     For Each bLineitem In bMinHarvLwrInCsvFileLines
                                                         If bLineitem.ToUpper.Contains(cVaribleName.ToUpper) Then
                                                             Dim bListOfSpcNamvalues() As String = pCSV.SplitWithQualifiers(bLineitem, ",", """", False)
@@ -228,18 +225,18 @@ Partial Public Class WoodstockBatchRuns
                                                                 For specIdx As Integer = 2 To bListOfSpcNamvalues.Length - 2
                                                                     newCutAgeStr += IIf(newCutAgeStr = "", "", ",") + Format(Val(bListOfSpcNamvalues(specIdx)), "#0")
                                                                 Next
-                                                                bOptLine = System.Text.RegularExpressions.Regex.Replace(bOptLine, "IN\(([^)]+)\)", "IN(" & newCutAgeStr & ")")
+                                                                cOptLine = System.Text.RegularExpressions.Regex.Replace(cOptLine, "IN\(([^)]+)\)", "IN(" & newCutAgeStr & ")")
                                                             Else
                                                                 'pick the third value for age if it is not a list
                                                                 newCutAgeStr = Format(Val(bListOfSpcNamvalues(2)), "#,000,000")
-                                                                bOptLine = bOptLine.Replace(cVaribleValue, newCutAgeStr)
+                                                                cOptLine = cOptLine.Replace(cVaribleValue, newCutAgeStr)
                                                             End If  'listFlag
-                                                            iBOptFileLines(bLineItmOdx1) = bOptLine.Split("|")(0)
-                                                            iBOptFileLines(bLineItmOdx1) &= "|" & bOptLine.Split("|")(1)
-                                                            iBOptFileLines(bLineItmOdx1) &= "|" & bOptLine.Split("|")(2)
-                                                            iBOptFileLines(bLineItmOdx1) &= "|[CUF]"
-                                                            iBOptFileLines(bLineItmOdx1) &= "|" & Now.ToString("yyMMddHH:mm")
-                                                            If iBOptFileLines(bLineItmOdx1).Length > 256 Then iBOptFileLines(bLineItmOdx1) = iBOptFileLines(bLineItmOdx1).Substring(0, 256)
+                                                            iCOptFileLines(cLineItmOdx1) = cOptLine.Split("|")(0)
+                                                            iCOptFileLines(cLineItmOdx1) &= "|" & cOptLine.Split("|")(1)
+                                                            iCOptFileLines(cLineItmOdx1) &= "|" & cOptLine.Split("|")(2)
+                                                            iCOptFileLines(cLineItmOdx1) &= "|[CUF]"
+                                                            iCOptFileLines(cLineItmOdx1) &= "|" & Now.ToString("yyMMddHH:mm")
+                                                            If iCOptFileLines(cLineItmOdx1).Length > 256 Then iCOptFileLines(cLineItmOdx1) = iCOptFileLines(cLineItmOdx1).Substring(0, 256)
                                                             Exit For
                                                         End If
                                                     Next
@@ -247,7 +244,7 @@ Partial Public Class WoodstockBatchRuns
                                             End If  'Not a comment line
                                         End If  'end contains cufFlag
                                     Next
-                                    System.IO.File.WriteAllLines(iCOptFile, iBOptFileLines)
+                                    System.IO.File.WriteAllLines(iCOptFile, iCOptFileLines)
                                 End If  'option File is empty
                             End If  'c_Option file exist
                         End If  'b_ csv file is empty
@@ -257,22 +254,21 @@ Partial Public Class WoodstockBatchRuns
 
             If "PreProcessing".Length > 0 Then 'preprocessing
                 'mos file modifications
-                msgFile = iModelDir & "\mosek.par"    'US1080205
-                xChged = False                       'US1080205
-                Dim xMosFileModLines() As String = Nothing      'US2746769
-                If Not (fGetMskParameterFileLines() Is Nothing) Then       'US1080205
+                mskParFile = iModelDir & "\mosek.par"
+                bModelMskParKept = False
+                If Not (fGetMskParameterFileLines() Is Nothing) Then
                     ' The model's own mosek.par is moved aside to mosek.par_tmp so post-processing can
                     ' restore it. Any older _tmp copy is deleted first, because File.Move throws if
                     ' the destination exists.
-                    If System.IO.File.Exists(msgFile) Then  'keep the model's own mosek.par file to restore it afterwards        'US1080205
-                        xChged = True       'US1080205
-                        If System.IO.File.Exists(msgFile & "_tmp") Then System.IO.File.Delete(msgFile & "_tmp")     'US1080205
-                        System.IO.File.Move(msgFile, msgFile & "_tmp")                                              'US1080205
-                    End If                  'US1080205
-                    System.IO.File.WriteAllLines(msgFile, fGetMskParameterFileLines())                                         'US1080205
-                End If                  'US1080205
+                    If System.IO.File.Exists(mskParFile) Then  'keep the model's own mosek.par file to restore it afterwards
+                        bModelMskParKept = True
+                        If System.IO.File.Exists(mskParFile & "_tmp") Then System.IO.File.Delete(mskParFile & "_tmp")
+                        System.IO.File.Move(mskParFile, mskParFile & "_tmp")
+                    End If
+                    System.IO.File.WriteAllLines(mskParFile, fGetMskParameterFileLines())
+                End If
 
-                '.run file modifications	US1028851
+                '.run file modifications
                 If ckGraphicsOff.Checked Then
                     If System.IO.File.Exists(iModelDir & "\" & iModelName & ".run") Then
                         Dim runFileText As String = System.IO.File.ReadAllText(iModelDir & "\" & iModelName & ".run")
@@ -319,7 +315,7 @@ Partial Public Class WoodstockBatchRuns
             If "Processing".Length > 0 Then 'processing
                 If ckBuild.Checked Then
                     'delete Woodstock MPS files before the build
-                    sCleanMpsFiles(iModelDir, iModelName)     'US1116415
+                    sCleanMpsFiles(iModelDir, iModelName)
 
                     'build
                     Dim oProcInfo As New System.Diagnostics.ProcessStartInfo(pWkPath)
@@ -327,35 +323,35 @@ Partial Public Class WoodstockBatchRuns
                     ' In VB an empty string equals Nothing, so an empty scenario name also leaves out
                     ' the /s option.
                     oProcInfo.Arguments = """" & iModelDir & "\" & iModelName & ".pri"" /o" & IIf(iScenarioName = Nothing, "", " /s """ & iScenarioName & """")
-                    oProc = New Process             'US102000069
+                    oProc = New Process
                     oProc.StartInfo = oProcInfo
 
                     Try
                         oProc.Start()
-                        gaProcessPool.Add(oProc)       'US107596
-                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal       'US108059
+                        gaProcessPool.Add(oProc)
+                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal
 
                         oProc.WaitForExit()
                         ' Only exit code 99 marks the build as failed. Other non-zero codes pass.
-                        If Not bReportFailure And oProc.ExitCode = 99 Then 'US1080205
-                            bReportFailure = True       'US1080205
-                            sMsg = "BuildFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"       'US1080205
-                        End If                      'US1080205
+                        If Not bReportFailure And oProc.ExitCode = 99 Then
+                            bReportFailure = True
+                            sMsg = "BuildFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"
+                        End If
                     Catch ex As Exception
                         Try
                             oProc.Kill()
                         Catch
                         End Try
-                        gaProcessPool.Remove(oProc)       'US107596
-                        bReportFailure = True       'US1080205
-                        sMsg = "BuildFail[" & ex.Message & "]"       'US1080205
+                        gaProcessPool.Remove(oProc)
+                        bReportFailure = True
+                        sMsg = "BuildFail[" & ex.Message & "]"
                     End Try
                 End If
 
-                If ckSolve.Checked And Not bReportFailure Then      'US1080205
+                If ckSolve.Checked And Not bReportFailure Then
 
                     '--------------------------------------------------------------------------------
-                    'US1080205 solve
+                    'solve
                     '--------------------------------------------------------------------------------
                     Dim oProcInfo As New System.Diagnostics.ProcessStartInfo(_iniSettings.ppGetMosekPath)
                     oProcInfo.WorkingDirectory = iModelDir
@@ -365,39 +361,38 @@ Partial Public Class WoodstockBatchRuns
                     oProcInfo.Arguments &= " -" & lfGetMosekObjectiveSenseFromWkBatFile(iModelDir & "\" & iModelName & ".bat")
                     oProcInfo.Arguments &= " " & iModelName & ".mps"
                     ' Only the file name is passed, because the working directory is the model folder.
-                    oProcInfo.Arguments &= " -p " & System.IO.Path.GetFileName(msgFile)                            'US2736744
+                    oProcInfo.Arguments &= " -p " & System.IO.Path.GetFileName(mskParFile)
                     oProc = New Process
                     oProc.StartInfo = oProcInfo
                     ' The parameter file is rewritten from the current grid values right before each
                     ' solve, when any is checked.
-                    If fGetMskParameterFileLines() IsNot Nothing Then System.IO.File.WriteAllLines(msgFile, fGetMskParameterFileLines()) 'US1080205
+                    If fGetMskParameterFileLines() IsNot Nothing Then System.IO.File.WriteAllLines(mskParFile, fGetMskParameterFileLines())
 
                     Try
                         ' Old basis and solution files are removed so the existence checks and the
                         ' rename to .prt below only see output from this solve.
-                        If System.IO.File.Exists(iModelDir & "\" & iModelName & ".bas") Then System.IO.File.Delete(iModelDir & "\" & iModelName & ".bas")        'US1080205
-                        If System.IO.File.Exists(iModelDir & "\" & iModelName & ".sol") Then System.IO.File.Delete(iModelDir & "\" & iModelName & ".sol")        'US1080205
+                        If System.IO.File.Exists(iModelDir & "\" & iModelName & ".bas") Then System.IO.File.Delete(iModelDir & "\" & iModelName & ".bas")
+                        If System.IO.File.Exists(iModelDir & "\" & iModelName & ".sol") Then System.IO.File.Delete(iModelDir & "\" & iModelName & ".sol")
 
                         ' The start date and time are written on two lines separated by LF.
                         ' StopTime.txt below uses the same layout.
-                        System.IO.File.WriteAllText(iModelDir & "\StartTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)     'US1083699
+                        System.IO.File.WriteAllText(iModelDir & "\StartTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)
                         oProc.Start()
-                        gaProcessPool.Add(oProc)       'US107596
-                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal       'US108059
+                        gaProcessPool.Add(oProc)
+                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal
 
                         If Not ckSolveTimeLimit.Checked Then
-                            oProc.WaitForExit()        'US982553
+                            oProc.WaitForExit()
                         Else
-                            'US140475
                             '-----------------------------------------------------------------------------------------------
-                            Dim bSolverTimedOut As Boolean = True       'US140475
+                            Dim bSolverTimedOut As Boolean = True
                             ' The limit is in hours, and fractions are allowed: 0.5 is 30 minutes.
                             ' Non-numeric text throws after the solver has started, and the outer
                             ' Catch kills it and reports SolveFail.
-                            Dim solveTimeLimit As Double = Double.Parse(cbSolveTimeLimit.Text)     'US982553
+                            Dim solveTimeLimit As Double = Double.Parse(cbSolveTimeLimit.Text)
                             Dim cpUsedTime As TimeSpan
 
-                            While bSolverTimedOut           'US982553
+                            While bSolverTimedOut
                                 If oProc.HasExited Then Exit While
                                 Threading.Thread.Sleep(5000)    'check the time every 5 seconds.
                                 ' Elapsed wall-clock time since the process started is used, not CPU
@@ -406,7 +401,7 @@ Partial Public Class WoodstockBatchRuns
                                 cpUsedTime = Now - oProc.StartTime
                                 If cpUsedTime.TotalHours > solveTimeLimit Then      'TotalHours is a double
                                     If Not oProc.HasExited Then oProc.Kill()
-                                    Threading.Thread.Sleep(5000)        'US1083999 allow time for the solver process to close
+                                    Threading.Thread.Sleep(5000)        'allow time for the solver process to close
                                     ' After the kill, this ends the other processes named "mosek" on
                                     ' the machine, sparing those the batch started for other rows.
                                     For Each proc As Process In Process.GetProcessesByName("mosek")
@@ -427,30 +422,30 @@ Partial Public Class WoodstockBatchRuns
                                             bReportFailure = True
                                             sMsg = "SolveFail[Solve time exceeded specified time limit of " & Format(solveTimeLimit, "#0.0") & " hours]"
                                         Else
-                                            ' US1116415 set the basis option to "MSK_BI_NEVER" in the Mosek parameter grid and retry the solve.
+                                            ' set the basis option to "MSK_BI_NEVER" in the Mosek parameter grid and retry the solve.
                                             Dim lBasisChk As Object = Nothing
                                             Dim lBasisVal As Object = Nothing
                                             For Each Rw1 As DataGridViewRow In dgvMsk.Rows
                                                 If Rw1.Cells("mParaCode").Value.ToString.Trim = "MSK_IPAR_INTPNT_BASIS" Then
                                                     lBasisChk = Rw1.Cells("mChk").Value
                                                     lBasisVal = Rw1.Cells("mParaVal").Value
-                                                    Rw1.Cells("mChk").Value = True          'US1116415
-                                                    Rw1.Cells("mParaVal").Value = "MSK_BI_NEVER"        'US1116415
+                                                    Rw1.Cells("mChk").Value = True
+                                                    Rw1.Cells("mParaVal").Value = "MSK_BI_NEVER"
                                                     Exit For
                                                 End If
-                                            Next    'US1116415
+                                            Next
 
-                                            ' US1116415: rewrite the par file
-                                            System.IO.File.WriteAllLines(msgFile, fGetMskParameterFileLines())  'US1080205
-                                            bSolveTimedOutRetry = True      'US1116415
+                                            ' rewrite the par file
+                                            System.IO.File.WriteAllLines(mskParFile, fGetMskParameterFileLines())
+                                            bSolveTimedOutRetry = True
 
-                                            System.IO.File.WriteAllText(iModelDir & "\StartTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)  'US2746769
+                                            System.IO.File.WriteAllText(iModelDir & "\StartTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)
                                             ' This restarts the same Process object with the same
                                             ' StartInfo, so StartTime now refers to the retry. The
                                             ' retry has its own time limit but no sweep of other
                                             ' "mosek" processes.
                                             oProc.Start()
-                                            While bSolverTimedOut           'US982553
+                                            While bSolverTimedOut
                                                 If oProc.HasExited Then Exit While
                                                 Threading.Thread.Sleep(5000)    'check the time every 5 seconds.
                                                 cpUsedTime = Now - oProc.StartTime
@@ -460,33 +455,32 @@ Partial Public Class WoodstockBatchRuns
                                                     bReportFailure = True
                                                     ' Cleared so that a retry that also times out is not
                                                     ' shown as "CompletedOnSolverRetry".
-                                                    bSolveTimedOutRetry = False      'US1116415
+                                                    bSolveTimedOutRetry = False
                                                     sMsg = "SolveFail[Retry With Basis Off Failed: Solve time exceeded specified time limit of " & Format(solveTimeLimit, "#0.0") & " hours]"
                                                 End If  'hours > solveTimeLimit
                                             End While
-                                            ' US1116415: set the basis option back to the user's setting.
+                                            ' set the basis option back to the user's setting.
                                             For Each Rw1 As DataGridViewRow In dgvMsk.Rows
                                                 If Rw1.Cells("mParaCode").Value.ToString.Trim = "MSK_IPAR_INTPNT_BASIS" Then
-                                                    Rw1.Cells("mChk").Value = lBasisChk          'US1116415
-                                                    Rw1.Cells("mParaVal").Value = lBasisVal        'US1116415
+                                                    Rw1.Cells("mChk").Value = lBasisChk
+                                                    Rw1.Cells("mParaVal").Value = lBasisVal
                                                     Exit For
                                                 End If
-                                            Next    'US1116415
-                                            If fGetMskParameterFileLines() IsNot Nothing Then System.IO.File.WriteAllLines(msgFile, fGetMskParameterFileLines())  'US1080205
+                                            Next
+                                            If fGetMskParameterFileLines() IsNot Nothing Then System.IO.File.WriteAllLines(mskParFile, fGetMskParameterFileLines())
                                         End If      'MSK_BI_NEVER
                                     End If      'Exit / RetryBasisOff
                                 End If  'hours > solveLimit
                             End While
-                        End If      'tst solveTimeLimit         'US982553
-                        System.IO.File.WriteAllText(iModelDir & "\StopTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)     'US1083699
+                        End If      'tst solveTimeLimit
+                        System.IO.File.WriteAllText(iModelDir & "\StopTime.txt", Now.ToShortDateString & ControlChars.Lf & Now.ToShortTimeString)
                         '--------------------------------------------------------------------------------
-                        'US1080205 
                         If Not bReportFailure And oProc.ExitCode > 0 Then
                             bReportFailure = True
                             sMsg = "SolveFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"
                         End If
                         If Not bReportFailure Then
-                            'US1080205 double check for errors from solver - exit code might not catch all errors
+                            'double check for errors from solver - exit code might not catch all errors
                             If Not System.IO.File.Exists(iModelDir & "\" & iModelName & ".sol") AndAlso Not System.IO.File.Exists(iModelDir & "\" & iModelName & ".prt") Then
                                 bReportFailure = True
                                 Dim solverError As String = "Solver Failed"
@@ -502,7 +496,7 @@ Partial Public Class WoodstockBatchRuns
                             End If
                         End If
                         If Not bReportFailure Then
-                            'US1080205: rename basis file to prt file
+                            'rename basis file to prt file
                             If System.IO.File.Exists(iModelDir & "\" & iModelName & ".prt") Then System.IO.File.Delete(iModelDir & "\" & iModelName & ".prt")
                             ' The basis file is preferred over the solution file when both exist.
                             If System.IO.File.Exists(iModelDir & "\" & iModelName & ".bas") Then
@@ -510,21 +504,20 @@ Partial Public Class WoodstockBatchRuns
                             ElseIf System.IO.File.Exists(iModelDir & "\" & iModelName & ".sol") Then
                                 System.IO.File.Move(iModelDir & "\" & iModelName & ".sol", iModelDir & "\" & iModelName & ".prt")
                             End If
-                        End If      'US1080911   Finished moving code inline 
+                        End If
 
                     Catch ex As Exception
                         Try
                             oProc.Kill()
                         Catch
                         End Try
-                        gaProcessPool.Remove(oProc)       'US107596
-                        bReportFailure = True       'US1080205
-                        sMsg = "SolveFail[" & ex.Message & "]"       'US1080205
+                        gaProcessPool.Remove(oProc)
+                        bReportFailure = True
+                        sMsg = "SolveFail[" & ex.Message & "]"
                     End Try
                 End If
                 '****************************************************************************************************************
-                'US1080205
-                If ckSolve.Checked And Not bReportFailure Then      'US1080205
+                If ckSolve.Checked And Not bReportFailure Then
                     'solve2WkmodeSol
                     Dim oProcInfo As New System.Diagnostics.ProcessStartInfo(ppLp2WkPath)
                     oProcInfo.WorkingDirectory = iModelDir
@@ -532,41 +525,41 @@ Partial Public Class WoodstockBatchRuns
                     oProcInfo.Arguments &= IIf(iScenarioName <> "", " /S """ & iScenarioName & """", "")
                     oProc = New Process
                     oProc.StartInfo = oProcInfo
-                    gaProcessPool.Add(oProc)       'US107596
+                    gaProcessPool.Add(oProc)
                     Try
                         oProc.Start()
-                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal       'US108059
+                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal
                         oProc.WaitForExit()
-                        If Not bReportFailure And oProc.ExitCode = 99 Then 'US1080205
-                            bReportFailure = True       'US1080205
-                            sMsg = "SolveLp2WkFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"       'US1080205
-                        End If                      'US1080205
-                        If Not bReportFailure Then      'US1080205
-                            Dim sSeqFile As String = iModelDir & "\" & iModelName & ".seq"      'US1080205
+                        If Not bReportFailure And oProc.ExitCode = 99 Then
+                            bReportFailure = True
+                            sMsg = "SolveLp2WkFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"
+                        End If
+                        If Not bReportFailure Then
+                            Dim sSeqFile As String = iModelDir & "\" & iModelName & ".seq"
                             ' With a scenario, the Scenarios\<scenario>\<model>._seq file is read.
                             ' Without one, <model>.seq in the model folder is read.
-                            If iScenarioName <> Nothing Then sSeqFile = iModelDir & "\Scenarios\" & iScenarioName & "\" & iModelName & "._seq"      'US1080911
-                            Try                                                                             'US1080205
-                                Dim seqFileText As String = System.IO.File.ReadAllText(sSeqFile)            'US1080205
+                            If iScenarioName <> Nothing Then sSeqFile = iModelDir & "\Scenarios\" & iScenarioName & "\" & iModelName & "._seq"
+                            Try
+                                Dim seqFileText As String = System.IO.File.ReadAllText(sSeqFile)
                                 ' An "INFEASIBLE" message later turns the row orange instead of red.
-                                If seqFileText.Contains("INFEASIBLE") Then                                  'US1080205
-                                    bReportFailure = True                                                   'US1080205
-                                    sMsg = "SolveFail[INFEASIBLE]"                                          'US1080205
-                                End If                                                                      'US1080205
-                            Catch ex As Exception                                                           'US1080205
-                                bReportFailure = True                                                       'US1080205
-                                sMsg = "SolveLp2WkFail[Failed [SEQ] Feasibility Testing (""" & sSeqFile & """)]"       'US1080205
-                            End Try                                                                         'US1080205
-                        End If      'US1080911   Finished moving code inline 
+                                If seqFileText.Contains("INFEASIBLE") Then
+                                    bReportFailure = True
+                                    sMsg = "SolveFail[INFEASIBLE]"
+                                End If
+                            Catch ex As Exception
+                                bReportFailure = True
+                                sMsg = "SolveLp2WkFail[Failed [SEQ] Feasibility Testing (""" & sSeqFile & """)]"
+                            End Try
+                        End If
 
-                        '-------------------------------------------------------------------------US1080205
+                        '-------------------------------------------------------------------------
                         'turn off small areas in the seq file after a solve with basis option "MSK_BI_NEVER'
                         'or after a retry of a timed out solve with the basis option turned off
                         '-------------------------------------------------------------------------
-                        If Not bReportFailure Then      'US1084781
+                        If Not bReportFailure Then
                             ' This reads the grid after the retry has reset it, so after a retry only
                             ' bSolveTimedOutRetry is true here.
-                            If fGetParaVal("MSK_IPAR_INTPNT_BASIS") = "MSK_BI_NEVER" Or bSolveTimedOutRetry Then      'US1083999
+                            If fGetParaVal("MSK_IPAR_INTPNT_BASIS") = "MSK_BI_NEVER" Or bSolveTimedOutRetry Then
                                 Dim seqFile As String = iModelDir & "\"
                                 Try
                                     If iScenarioName.Length > 0 Then
@@ -579,20 +572,20 @@ Partial Public Class WoodstockBatchRuns
                                     bReportFailure = True
                                     sMsg = "SolveLp2WkFail[Failed [SEQ] small area removal cleaning (""" & seqFile & """)]"
                                 End Try
-                            End If                  'US1100604
+                            End If
                         End If
                     Catch ex As Exception
                         Try
                             oProc.Kill()
                         Catch
                         End Try
-                        gaProcessPool.Remove(oProc)       'US107596
-                        bReportFailure = True       'US1080205
-                        sMsg = "SolveLp2WkFail[" & ex.Message & "]"       'US1080205
+                        gaProcessPool.Remove(oProc)
+                        bReportFailure = True
+                        sMsg = "SolveLp2WkFail[" & ex.Message & "]"
                     End Try
                 End If      'solve2WkmodeSol
 
-                If ckRun.Checked And Not bReportFailure Then      'US1080205
+                If ckRun.Checked And Not bReportFailure Then
                     'run
                     Dim oProcInfo As New System.Diagnostics.ProcessStartInfo(pWkPath)
                     oProcInfo.WorkingDirectory = iModelDir
@@ -601,45 +594,44 @@ Partial Public Class WoodstockBatchRuns
                     oProc.StartInfo = oProcInfo
                     Try
                         oProc.Start()
-                        gaProcessPool.Add(oProc)       'US107596
-                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal       'US108059
+                        gaProcessPool.Add(oProc)
+                        If pCpuBelowNormal Then oProc.PriorityClass = ProcessPriorityClass.BelowNormal
 
                         'Need to check for success of run or not, so when run fails, kill the loop waiting for Run CPU time to increment
-                        'US1080911 move run fail surveillance inline
-                        Dim bSolverRunning As Boolean = True
-                        Dim iCnt1 As Integer = 0
-                        While bSolverRunning
+                        Dim bRunRunning As Boolean = True
+                        Dim iCpuSeconds As Integer = 0
+                        While bRunRunning
                             If oProc.HasExited Then Exit While
-                            iCnt1 = Int(oProc.TotalProcessorTime.TotalSeconds)
+                            iCpuSeconds = Int(oProc.TotalProcessorTime.TotalSeconds)
                             System.Threading.Thread.Sleep(5000)
-                            If iCnt1 = Int(oProc.TotalProcessorTime.TotalSeconds) Then
+                            If iCpuSeconds = Int(oProc.TotalProcessorTime.TotalSeconds) Then
                                 System.Threading.Thread.Sleep(15000)
-                                If iCnt1 = Int(oProc.TotalProcessorTime.TotalSeconds) Then
+                                If iCpuSeconds = Int(oProc.TotalProcessorTime.TotalSeconds) Then
                                     ' A run that stalls is killed, and the row fails.
                                     If Not oProc.HasExited Then
                                         oProc.Kill()
                                         bReportFailure = True
                                         sMsg = "RunFail[No CPU time used for 20 seconds: the run was stopped]"
                                     End If
-                                    bSolverRunning = False
+                                    bRunRunning = False
                                 End If
                             End If
                         End While
 
                         ' Exit code 99 marks the run as failed.
-                        If Not bReportFailure AndAlso oProc.ExitCode = 99 Then      'US1080205	'US140475
-                            bReportFailure = True       'US1080205
-                            sMsg = "RunFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"       'US1080205
-                        End If                      'US1080205
+                        If Not bReportFailure AndAlso oProc.ExitCode = 99 Then
+                            bReportFailure = True
+                            sMsg = "RunFail[process Exit Code: " & oProc.ExitCode.ToString() & "]"
+                        End If
 
                     Catch ex As Exception
                         Try
                             oProc.Kill()
                         Catch
                         End Try
-                        gaProcessPool.Remove(oProc)       'US107596
-                        bReportFailure = True       'US1080205
-                        sMsg = "RunFail[" & ex.Message & "]"       'US1080205
+                        gaProcessPool.Remove(oProc)
+                        bReportFailure = True
+                        sMsg = "RunFail[" & ex.Message & "]"
                     End Try
 
                     If ckWkEnableGraphicSectionLooping.Checked And Not bReportFailure Then
@@ -655,28 +647,28 @@ Partial Public Class WoodstockBatchRuns
 
             If "PostProcessing".Length > 0 Then 'postprocessing
                 'mos file modifications
-                If xChged Then       'US1080205
-                    If System.IO.File.Exists(msgFile & "_tmp") Then     'US1080205
-                        If System.IO.File.Exists(msgFile) Then System.IO.File.Delete(msgFile)   'US1080205
-                        System.IO.File.Move(msgFile & "_tmp", msgFile)      'US1080205
-                    End If                  'US1080205
-                ElseIf fGetMskParameterFileLines() IsNot Nothing Then       'the par file was written for the run     'US1080205
-                    If System.IO.File.Exists(msgFile) Then System.IO.File.Delete(msgFile)       'US1080205
-                End If                  'US1080205
+                If bModelMskParKept Then
+                    If System.IO.File.Exists(mskParFile & "_tmp") Then
+                        If System.IO.File.Exists(mskParFile) Then System.IO.File.Delete(mskParFile)
+                        System.IO.File.Move(mskParFile & "_tmp", mskParFile)
+                    End If
+                ElseIf fGetMskParameterFileLines() IsNot Nothing Then       'the par file was written for the run
+                    If System.IO.File.Exists(mskParFile) Then System.IO.File.Delete(mskParFile)
+                End If
 
-                '.run file modifications	US1028851
+                '.run file modifications
                 If ckGraphicsOff.Checked AndAlso System.IO.File.Exists(iModelDir & "\" & iModelName & ".run") Then
                     Dim runFileText As String = System.IO.File.ReadAllText(iModelDir & "\" & iModelName & ".run")
                     runFileText = runFileText.Replace("*GRAPHICS OFF", "*GRAPHICS ON")
                     System.IO.File.WriteAllText(iModelDir & "\" & iModelName & ".run", runFileText)
                 End If
 
-                If Not bReportFailure Then      'US1080205
-                    If ckWkEnableSeqEbmGoalReport.Checked And Not bReportFailure Then       'US1080205
+                If Not bReportFailure Then
+                    If ckWkEnableSeqEbmGoalReport.Checked And Not bReportFailure Then
                         Dim seqEbmGoalReport As New ParseSEQFileGoals.ParseSEQFile
                         ' A run without a scenario has its schedule in the model folder.
                         seqEbmGoalReport.ParseFile(IIf(iScenarioName = Nothing, iModelDir & "\" & iModelName & ".seq", iModelDir & "\Scenarios\" & iScenarioName & "\" & iModelName & "._seq"))
-                    End If      'US1080911   Finished moving code inline 
+                    End If
 
                     'condition file modifications
                     Dim conditionFile As String = iModelDir & "\Condition.csv"
@@ -693,28 +685,27 @@ Partial Public Class WoodstockBatchRuns
                 End If
             End If
             ' The timer thread is stopped before the final status is written to the grid.
-            oWkProc.Abort()      'US_102000050
+            oTimerThread.Abort()
 
 
             If "MainFormStatusUpdate".Length > 0 Then 'mainformstatusupdate
                 'populate grid (a row that ends before the timer's first tick still reads "Waiting....", with no "|")
                 dgv.Rows(iRowIdx).Cells("status").Value = "Completed....|" & (dgv.Rows(iRowIdx).Cells("status").Value.ToString & "|").Split("|")(1)
                 dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = Color.FromArgb(140, 220, 160)
-                'US136550 Tab Feature keep track of progress of scenario runs
+                'keep track of progress of scenario runs
                 sLoadOutputs(New DataGridViewRow() {dgv.Rows(iRowIdx)})
                 My.Application.DoEvents()
 
                 ' A successful retry gets its own label and a darker green.
-                If bSolveTimedOutRetry Then     'US1116415
+                If bSolveTimedOutRetry Then
                     dgv.Rows(iRowIdx).Cells("status").Value = dgv.Rows(iRowIdx).Cells("status").Value.ToString.Replace("Completed....", "CompletedOnSolverRetry....")
-                    dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(107, 163, 114) 'Green   'US107764
-                End If      'US1116415
+                    dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = System.Drawing.Color.FromArgb(107, 163, 114) 'Green
+                End If
 
                 ' The failure status is set last, so it overrides the completed and retry colours.
                 If bReportFailure Then
-                    dgv.Rows(iRowIdx).Cells("status").Value = "Failed!!!!|" & dgv.Rows(iRowIdx).Cells("status").Value.ToString.Split("|")(1) & ":  " & sMsg       'US1080205
+                    dgv.Rows(iRowIdx).Cells("status").Value = "Failed!!!!|" & dgv.Rows(iRowIdx).Cells("status").Value.ToString.Split("|")(1) & ":  " & sMsg
                     dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = Color.Red
-                    'US1080911   Finished moving code inline 
                     If sMsg.Contains("INFEASIBLE") Then dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = Color.Orange
 
                     'blank out loaded outputs
@@ -727,25 +718,24 @@ Partial Public Class WoodstockBatchRuns
                 End If
             End If
 
-            'US1080811
-            'US1080911 'clean mps files
+            ''clean mps files
             If ckCleanMPS.Checked AndAlso Not bReportFailure Then
                 ' The solve step reads <model>.mps, so MPS files are kept when a build is done without
                 ' a solve.
-                If ckBuild.Checked And Not ckSolve.Checked Then ' do not clean MPS if a model build is conducted without a model solve 'US2271823 US1814629
+                If ckBuild.Checked And Not ckSolve.Checked Then ' do not clean MPS if a model build is conducted without a model solve
                 Else
-                    sCleanMpsFiles(iModelDir, iModelName)     'US1116415
+                    sCleanMpsFiles(iModelDir, iModelName)
                 End If
             End If
         Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
             ' A step that throws ends the row as failed, with its timer stopped, so the batch goes on.
-            oWkProc.Abort()
+            oTimerThread.Abort()
             dgv.Rows(iRowIdx).Cells("status").Value = "Failed!!!!|" & (dgv.Rows(iRowIdx).Cells("status").Value.ToString & "|").Split("|")(1) & ":  " & ex.Message
             dgv.Rows(iRowIdx).DefaultCellStyle.BackColor = Color.Red
         End Try
 
         ' The count is never decremented below zero.
-        If gnThreadCnt > 0 Then gnThreadCnt -= 1                                                   'US1108000
+        If gnThreadCnt > 0 Then gnThreadCnt -= 1
 
     End Sub
 
