@@ -13,12 +13,11 @@ Partial Public Class WoodstockBatchRuns
     ''' Any method bound to this delegate must take these four arguments in this order.
     ''' </summary>
     Public Delegate Sub processWkDelegate(ByVal iModelDir As String, ByVal iModelName As String, ByVal iScenarioName As String, ByVal iRowIdx As Integer)
-    Public Delegate Sub processTimerDelegate(ByVal cntyIdx As Integer, ByVal cName As String)
+    Public Delegate Sub processTimerDelegate(ByVal rowIdx As Integer, ByVal rType As String)
 
     Public Function DataTable2Dbf(ByVal dt As DataTable, ByVal DbfName As String, Optional ByVal Append As Boolean = False) As Exception
         Dim dbConn As OleDbConnection = Nothing
         Try
-            Dim lckDbf As Integer = IIf(dt.Rows.Count Mod 2 = 0, dt.Rows.Count, dt.Rows.Count - 1)
             ' The leading comma makes Contains match only from the start of a word. It also
             ' matches any prefix of a reserved word, so a column named "dat" becomes "dat1".
             Dim lReserved1 As String = ",char,numeric,date,logical"
@@ -206,8 +205,6 @@ Partial Public Class WoodstockBatchRuns
         Public ReadOnly Property ppGetMosekPath As String
             Get
                 If psWkIniFound Then
-                    Dim psMosekPathFound As Boolean = False
-                    Dim psMoseckPathString As String = ""
                     For lineIdx As Integer = 0 To psWkIniLines.Length - 1
                         Dim iLine As String = psWkIniLines(lineIdx)
                         If iLine.Contains("[Mosek]") Then
@@ -261,8 +258,6 @@ Partial Public Class WoodstockBatchRuns
         Public Property ppPathToWoodstock As String
             Get
                 If psWkeIniFound Then
-                    Dim psPathToWoodstockFound As Boolean = False
-                    Dim psPathToWoodstockPath As String = ""
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
@@ -283,8 +278,6 @@ Partial Public Class WoodstockBatchRuns
             End Get
             Set(ByVal value As String)
                 If psWkeIniFound Then
-                    Dim psPathToWoodstockFound As Boolean = False
-                    Dim psPathToWoodstockPath As String = ""
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
@@ -306,8 +299,6 @@ Partial Public Class WoodstockBatchRuns
         Public Property ppPathToWoodstock2015 As String
             Get
                 If psWkeIniFound Then
-                    Dim psPathToWoodstockFound As Boolean = False
-                    Dim psPathToWoodstockPath As String = ""
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
@@ -325,8 +316,6 @@ Partial Public Class WoodstockBatchRuns
             End Get
             Set(ByVal value As String)
                 If psWkeIniFound Then
-                    Dim psPathToWoodstockFound As Boolean = False
-                    Dim psPathToWoodstockPath As String = ""
                     For lineIdx As Integer = 0 To psWkeIniLines.Length - 1
                         Dim iLine As String = psWkeIniLines(lineIdx)
                         If iLine.Contains("[General]") Then
@@ -395,8 +384,8 @@ Partial Public Class WoodstockBatchRuns
         Public rType As String
         Public StartDelegate As processTimerDelegate
         ''' <summary>
-        ''' rowIdx is passed as the delegate's cntyIdx and rType as its cName. Both fields and
-        ''' StartDelegate must be set before this is called.
+        ''' rowIdx and rType are passed on to the delegate. Both fields and StartDelegate must be
+        ''' set before this is called.
         ''' </summary>
         Public Sub StartProcessTimer()
             ' This method’s signature must match the signature of the Delegate.

@@ -421,7 +421,7 @@ Partial Public Class WoodstockBatchRuns
         End If
     End Sub
 
-    Private Sub tssbSetCountiesOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbnSetAllOff.Click, tssbSetAllOff.Click
+    Private Sub tsbnSetAllOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbnSetAllOff.Click, tssbSetAllOff.Click
         ' Bulk check changes are ignored while runs are in progress.
         If gbThreadsRunning = True Then Exit Sub
         For r = 0 To dgv.Rows.Count - 1
@@ -430,7 +430,7 @@ Partial Public Class WoodstockBatchRuns
         Next
     End Sub
 
-    Private Sub tssbSetCountiesOnAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tssbSetAll.Click, tssbSetAllOn.Click
+    Private Sub tssbSetAllOn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tssbSetAll.Click, tssbSetAllOn.Click
         If gbThreadsRunning = True Then Exit Sub
         For r = 0 To dgv.Rows.Count - 1
             dgv.Rows(r).Cells("chk").Value = True
@@ -445,7 +445,7 @@ Partial Public Class WoodstockBatchRuns
         tsbnAlwaysTop.Checked = Not tsbnAlwaysTop.Checked
     End Sub
 
-    Private Sub tsbnClearCntyStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbnClearStatus.Click
+    Private Sub tsbnClearStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbnClearStatus.Click
         If gbThreadsRunning = True Then Exit Sub
         For r = 0 To dgv.Rows.Count - 1
             dgv.Rows(r).Cells("status").Value = "Not Strated"
@@ -473,7 +473,7 @@ Partial Public Class WoodstockBatchRuns
         dgv.ClearSelection()
     End Sub
 
-    Private Sub data_toolstrip_select_bn_switch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsSelectBnSwitch.Click
+    Private Sub tsSelectBnSwitch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsSelectBnSwitch.Click
         For Each r As DataGridViewRow In dgv.Rows
             r.Selected = IIf(r.Selected = True, False, True)
         Next

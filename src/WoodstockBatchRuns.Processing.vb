@@ -227,19 +227,19 @@ Partial Public Class WoodstockBatchRuns
         End If
 
         ' Copies are walked, as the dispatcher may still be adding threads and processes.
-        For Each ppp As Object In gaThreadPool.ToArray
-            If DirectCast(ppp, Thread).Name.Contains("wk") Then
-                If DirectCast(ppp, Thread).IsAlive Then
-                    DirectCast(ppp, Thread).Abort()
+        For Each poolThread As Thread In gaThreadPool.ToArray
+            If poolThread.Name.Contains("wk") Then
+                If poolThread.IsAlive Then
+                    poolThread.Abort()
                 End If
             End If
         Next
 
         ' External processes are killed separately, because aborting the managed threads does not
         ' end them.
-        For Each ppp As Object In gaProcessPool.ToArray
-            If Not DirectCast(ppp, Process).HasExited Then
-                DirectCast(ppp, Process).Kill()
+        For Each poolProcess As Process In gaProcessPool.ToArray
+            If Not poolProcess.HasExited Then
+                poolProcess.Kill()
             End If
         Next
 

@@ -261,7 +261,6 @@ Partial Public Class WoodstockBatchRuns
 
                                 Case "first"
                                     Dim liLower As Integer = gdAppOuts(k).perLower
-                                    Dim liUpper As Integer = gdAppOuts(k).perUpper
                                     Dim ldSum As Double = 0.0
 
                                     ' Only perLower is used here; perUpper is ignored.
@@ -337,32 +336,28 @@ Partial Public Class WoodstockBatchRuns
 
     Private Function fHasAppOutsChanged() As Boolean
 
-        ' This holds the same dictionary as gdAppOuts, not a copy.
-        Dim leTempDict As Dictionary(Of String, psOuts) = gdAppOuts
         Dim leTempAppOuts As Dictionary(Of String, psOuts) = fLoadAppOutsDictionary()
 
         ' Scale is not compared here and is not part of the key, so a change of scale alone
         ' returns False.
-        If leTempAppOuts.Count <> leTempDict.Count Then Return True    ' Not the Same number of Output
-
-        Dim lbHasOutChange As Boolean = False
+        If leTempAppOuts.Count <> gdAppOuts.Count Then Return True    ' Not the Same number of Output
 
         For Each k In leTempAppOuts.Keys
-            If leTempDict.ContainsKey(k) = True Then
-                If leTempDict(k).name <> leTempAppOuts(k).name Then Return True
-                If leTempDict(k).stat <> leTempAppOuts(k).stat Then Return True
-                If leTempDict(k).perLower <> leTempAppOuts(k).perLower Then Return True
-                If leTempDict(k).perUpper <> leTempAppOuts(k).perUpper Then Return True
+            If gdAppOuts.ContainsKey(k) = True Then
+                If gdAppOuts(k).name <> leTempAppOuts(k).name Then Return True
+                If gdAppOuts(k).stat <> leTempAppOuts(k).stat Then Return True
+                If gdAppOuts(k).perLower <> leTempAppOuts(k).perLower Then Return True
+                If gdAppOuts(k).perUpper <> leTempAppOuts(k).perUpper Then Return True
             Else
                 Return True
             End If
         Next
-        For Each k In leTempDict.Keys
+        For Each k In gdAppOuts.Keys
             If leTempAppOuts.ContainsKey(k) = True Then
-                If leTempDict(k).name <> leTempAppOuts(k).name Then Return True
-                If leTempDict(k).stat <> leTempAppOuts(k).stat Then Return True
-                If leTempDict(k).perLower <> leTempAppOuts(k).perLower Then Return True
-                If leTempDict(k).perUpper <> leTempAppOuts(k).perUpper Then Return True
+                If gdAppOuts(k).name <> leTempAppOuts(k).name Then Return True
+                If gdAppOuts(k).stat <> leTempAppOuts(k).stat Then Return True
+                If gdAppOuts(k).perLower <> leTempAppOuts(k).perLower Then Return True
+                If gdAppOuts(k).perUpper <> leTempAppOuts(k).perUpper Then Return True
             Else
                 Return True
             End If
@@ -445,7 +440,6 @@ Partial Public Class WoodstockBatchRuns
     Private Function fGetPathToWoodstock() As String
         Dim lsWKTempPath As String = ""
         pWKPathList = New List(Of String)
-        Dim laWKPathList As List(Of String) = pWKPathList
         ' Drives and folders are searched in this order. The first folder holding any wk32.exe
         ' returns its highest version, even if a later folder holds a newer one.
         For Each drive In {"C:\", "D:\", "E:\"}
@@ -457,7 +451,7 @@ Partial Public Class WoodstockBatchRuns
                             If lsWKFilePath = "" Then
                                 lsWKFilePath = wkPath & "\wk32.exe"
 
-                                laWKPathList.Add(lsWKFilePath)
+                                pWKPathList.Add(lsWKFilePath)
                             Else
                                 ' The version is read from the six characters after the first
                                 ' three of each folder name. For example, a folder named
@@ -468,9 +462,9 @@ Partial Public Class WoodstockBatchRuns
 
                                 If lndVerWk32 > lndVerTemp Then
                                     lsWKFilePath = wkPath & "\wk32.exe"
-                                    laWKPathList.Add(lsWKFilePath)
+                                    pWKPathList.Add(lsWKFilePath)
                                 Else
-                                    laWKPathList.Add(wkPath & "\wk32.exe")
+                                    pWKPathList.Add(wkPath & "\wk32.exe")
                                 End If
                             End If
 
@@ -489,7 +483,7 @@ Partial Public Class WoodstockBatchRuns
                 If s.Split("|")(0) = "WKPath" Then
                     lsWKTempPath = s.Split("|")(1)
                     If File.Exists(lsWKTempPath) Then
-                        laWKPathList.Add(lsWKTempPath)
+                        pWKPathList.Add(lsWKTempPath)
                         Return lsWKTempPath
                     End If
                 End If
@@ -504,7 +498,7 @@ Partial Public Class WoodstockBatchRuns
             If File.Exists(lsTemp) Then
                 File.WriteAllText(System.IO.Path.GetTempPath & "GarreDex.wkpath", "WKPath|" & lsTemp)
                 lbTest = True
-                laWKPathList.Add(lsTemp)
+                pWKPathList.Add(lsTemp)
                 Return lsTemp
             End If
         End While
