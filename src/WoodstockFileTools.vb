@@ -62,19 +62,19 @@ Public Class WoodstockFileTools
         Return lslOutList
     End Function
 
-    Public Shared Function fSeqFileCommentOutSmallAreas(ff As String, Optional iMinArea As Double = 0.00001, Optional iSupressMsgBox As Boolean = False, Optional iDelete As Boolean = False) As Boolean
-        Dim lfBackupFile As String = Strings.Replace(ff, "seq", "bkseq", Compare:=CompareMethod.Text)
+    Public Shared Function fSeqFileCommentOutSmallAreas(iFilePath As String, Optional iMinArea As Double = 0.00001, Optional iSupressMsgBox As Boolean = False, Optional iDelete As Boolean = False) As Boolean
+        Dim lfBackupFile As String = Strings.Replace(iFilePath, "seq", "bkseq", Compare:=CompareMethod.Text)
         Dim liCnt As Integer = 0
         Dim ldblAreaSum As Double = 0
 
-        ' File.Copy does not overwrite, so an old backup is removed first, even when ff is
+        ' File.Copy does not overwrite, so an old backup is removed first, even when iFilePath is
         ' missing.
         If File.Exists(lfBackupFile) Then File.Delete(lfBackupFile)
-        If File.Exists(ff) Then
-            File.Copy(ff, lfBackupFile)
+        If File.Exists(iFilePath) Then
+            File.Copy(iFilePath, lfBackupFile)
             System.Threading.Thread.Sleep(50)
-            If File.Exists(ff) Then
-                Dim lsFile() As String = File.ReadAllLines(ff)
+            If File.Exists(iFilePath) Then
+                Dim lsFile() As String = File.ReadAllLines(iFilePath)
                 Dim lsList As New List(Of String)
                 Dim lbStart As Boolean = False 'Only clear out comments before Strata Created but unharvested
                 For i As Integer = 0 To lsFile.Length - 1
@@ -125,7 +125,7 @@ Public Class WoodstockFileTools
                     ' before the first original line.
                     lsFile(0) = lsHDR + lsFile(0)
                     If iDelete Then lsList(0) = lsHDR + lsList(0)
-                    File.WriteAllLines(ff, IIf(iDelete, lsList.ToArray, lsFile))
+                    File.WriteAllLines(iFilePath, IIf(iDelete, lsList.ToArray, lsFile))
 
                     If Not iSupressMsgBox Then MsgBox(
                         Strings.Format(liCnt, "#,##0") & " Seq File Lines Having Area < " & Strings.Format(iMinArea, "#0.00000") & "ha " & IIf(iDelete, "Deleted", "Commented Out") & "" & vbLf &
@@ -135,9 +135,9 @@ Public Class WoodstockFileTools
                     )
                 Else
                     'Revert to the backup since there were no changes
-                    If File.Exists(ff) Then File.Delete(ff)
+                    If File.Exists(iFilePath) Then File.Delete(iFilePath)
                     ' Restoring the backup leaves no bkseq file when nothing was marked.
-                    File.Move(lfBackupFile, ff)
+                    File.Move(lfBackupFile, iFilePath)
                     If Not iSupressMsgBox Then MsgBox("File Left Unchanged as No Areas < " & Strings.Format(iMinArea, "#0.00000") & "ha Found in seq File")
                 End If
 
@@ -148,17 +148,16 @@ Public Class WoodstockFileTools
         Return False
     End Function
 
-    Public Shared Function fSeqFileCommentOutDeathActions(ff As String) As Boolean
-        Dim lfBackupFile As String = Strings.Replace(ff, "seq", "bkseq", Compare:=CompareMethod.Text)
+    Public Shared Function fSeqFileCommentOutDeathActions(iFilePath As String) As Boolean
+        Dim lfBackupFile As String = Strings.Replace(iFilePath, "seq", "bkseq", Compare:=CompareMethod.Text)
         Dim liCnt As Integer = 0
-        Dim ldblAreaSum As Double = 0
 
         If File.Exists(lfBackupFile) Then File.Delete(lfBackupFile)
-        If File.Exists(ff) Then
-            File.Copy(ff, lfBackupFile)
+        If File.Exists(iFilePath) Then
+            File.Copy(iFilePath, lfBackupFile)
             System.Threading.Thread.Sleep(50)
-            If File.Exists(ff) Then
-                Dim lsFile() As String = File.ReadAllLines(ff)
+            If File.Exists(iFilePath) Then
+                Dim lsFile() As String = File.ReadAllLines(iFilePath)
                 Dim lbStart As Boolean = False 'Only clear out comments before Strata Created but unharvested
                 For i As Integer = 0 To lsFile.Length - 1
                     If lbStart Then
@@ -190,7 +189,7 @@ Public Class WoodstockFileTools
                             ";" & vbCrLf &
                             ";" & vbCrLf &
                             lsFile(0)
-                File.WriteAllLines(ff, lsFile)
+                File.WriteAllLines(iFilePath, lsFile)
                 MsgBox(Strings.Format(liCnt, "#,##0") & " Seq File Lines Commented out" & vbLf &
                        "Origional File Backed-Up To: " & vbLf &
                        """" & lfBackupFile & """"
@@ -202,7 +201,7 @@ Public Class WoodstockFileTools
         Return False
     End Function
 
-    Public Shared Function fWkFileDeleteLinesContaining(ff As String, iFind As String) As Boolean
+    Public Shared Function fWkFileDeleteLinesContaining(iFilePath As String, iFind As String) As Boolean
         'Delete lines in a wk file if they contain any of the '|' separated strings in 'iFind'
 
         Dim llsFind As New List(Of String)
@@ -212,20 +211,19 @@ Public Class WoodstockFileTools
             If lsL <> "" Then llsFind.Add(lsL)
         Next
         Dim lbCommentLine As Boolean = False
-        Dim lsExt As String = Path.GetExtension(ff)
+        Dim lsExt As String = Path.GetExtension(iFilePath)
         ' For example, "plan.seq" becomes "planbk.seq". Every occurrence of the extension text in
         ' the path is replaced, and a path with no extension makes Replace throw on the empty
         ' search string.
-        Dim lfBackupFile As String = ff.Replace(lsExt, "bk" & lsExt)
+        Dim lfBackupFile As String = iFilePath.Replace(lsExt, "bk" & lsExt)
         Dim liCnt As Integer = 0
-        Dim ldblAreaSum As Double = 0
 
         If File.Exists(lfBackupFile) Then File.Delete(lfBackupFile)
-        If File.Exists(ff) Then
-            File.Copy(ff, lfBackupFile)
+        If File.Exists(iFilePath) Then
+            File.Copy(iFilePath, lfBackupFile)
             System.Threading.Thread.Sleep(50)
-            If File.Exists(ff) Then
-                Dim lsFile() As String = File.ReadAllLines(ff)
+            If File.Exists(iFilePath) Then
+                Dim lsFile() As String = File.ReadAllLines(iFilePath)
                 Dim lslList As New List(Of String)
                 For i As Integer = 0 To lsFile.Length - 1
                     Try
@@ -253,9 +251,9 @@ Public Class WoodstockFileTools
                 ' The backup already exists here. Declining leaves both it and the original
                 ' untouched, and True is still returned.
                 If MsgBox("This will Delete " & Strings.Format(liCnt, "#,##0") & " Lines from " & vbLf &
-                          "[" & ff & "]" & vbLf &
+                          "[" & iFilePath & "]" & vbLf &
                           "Do you want to continue?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    File.WriteAllLines(ff, lslList.ToArray)
+                    File.WriteAllLines(iFilePath, lslList.ToArray)
                     MsgBox(Strings.Format(liCnt, "#,##0") & " " & lsExt & " File Lines Deleted" & vbLf &
                            "Origional File Backed-Up To: " & vbLf &
                            """" & lfBackupFile & """"

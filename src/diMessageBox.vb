@@ -10,7 +10,7 @@ Public Class diMessageBox
 
 #Region "Form Based Functions"
 
-    Private Sub GrowthAndYieldTool_MessageBox_Load(ByVal sender As Object, _
+    Private Sub diMessageBox_Load(ByVal sender As Object, _
     ByVal e As System.EventArgs) Handles Me.Load
 
         ' This matches the designer minimum; OnPaint may raise the width later to fit the caption.

@@ -36,8 +36,8 @@ Public Class diSqlserverDatabaseBrowser
             If Me.pServerListSearch Then
                 ' Returns a DataTable with a Name column per instance found on the network; the search
                 ' can take several seconds.
-                Dim lDbt As Object = Microsoft.SqlServer.Management.Smo.SmoApplication.EnumAvailableSqlServers
-                If lDbt.rows.count > 0 Then
+                Dim lDbt As DataTable = Microsoft.SqlServer.Management.Smo.SmoApplication.EnumAvailableSqlServers
+                If lDbt.Rows.Count > 0 Then
                     Me.cbServers.Enabled = True
                     For Each ldbr As DataRow In lDbt.Rows
                         Me.cbServers.Items.Add(ldbr("Name").ToString)
@@ -236,8 +236,7 @@ Public Class diSqlserverDatabaseBrowser
                 Me.cbDatabases.SelectedIndex = 0
             End If
         Catch lexErr As System.Exception
-            Dim lsMsg As String = lexErr.Message
-            MsgBox(lsMsg)
+            MsgBox(lexErr.Message)
         End Try
 
     End Sub
@@ -281,8 +280,7 @@ Public Class diSqlserverDatabaseBrowser
                 Me.cbDboName.SelectedIndex = 0
             End If
         Catch lexErr As System.Exception
-            Dim lsMsg As String = lexErr.Message
-            MsgBox(lsMsg)
+            MsgBox(lexErr.Message)
         End Try
     End Sub
 

@@ -179,15 +179,15 @@ Public Class myUtilities_SQL
             ' VB compares Nothing and "" as equal, so an empty iConstFieldsSql is skipped too. For
             ' example, "'A' AS src" gives "SELECT 'A' AS src,* FROM plan".
             If iConstFieldsSql <> Nothing Then lsSql = "SELECT " & iConstFieldsSql & ",* FROM " & Path.GetFileNameWithoutExtension(iDbfPath)
-            Dim ldbcmdDelete As New OleDbCommand(lsSql, lconOLEDB)
+            Dim ldbcmdSelect As New OleDbCommand(lsSql, lconOLEDB)
 
 
             'transfer to a datatable so you are not limited by file size, if that means anything
             Dim ldtSrc As New DataTable("VpfDbf")
-            ldtSrc.Load(ldbcmdDelete.ExecuteReader)
+            ldtSrc.Load(ldbcmdSelect.ExecuteReader)
 
             'cleanup & close
-            ldbcmdDelete.Dispose()
+            ldbcmdSelect.Dispose()
             lconOLEDB.Close()
             lconOLEDB.Dispose()
 
