@@ -443,7 +443,7 @@ Public Class Tools
     ''' pass too. With no new name there is nothing to rename to.
     ''' </summary>
     Private Sub bnModelRename_Click(sender As System.Object, e As System.EventArgs) Handles bnModelRename.Click, bnBaseDirUpdate.Click
-        Dim filecount As Boolean = False
+        Dim renamed As Boolean = False
         If tbNewModelName.Text.Trim = "" Then Exit Sub
 
         'Rename Files
@@ -453,7 +453,7 @@ Public Class Tools
             If System.IO.Path.GetFileNameWithoutExtension(fl) = tbCurrentModelName.Text And Not pWkCoreFileExt.Contains(System.IO.Path.GetExtension(fl).ToLower) Then
                 Dim xFile As String = System.IO.Path.Combine(pModelDir, System.IO.Path.GetFileName(fl).Replace(tbCurrentModelName.Text, tbNewModelName.Text))
                 System.IO.File.Move(fl, xFile)
-                filecount = True
+                renamed = True
             End If
         Next
 
@@ -464,12 +464,12 @@ Public Class Tools
             If System.IO.Path.GetFileName(drn).Split(".")(0) = tbCurrentModelName.Text Then
                 Dim xDir As String = System.IO.Path.Combine(pModelDir, System.IO.Path.GetFileName(drn).Replace(tbCurrentModelName.Text, tbNewModelName.Text))
                 System.IO.Directory.Move(drn, xDir)
-                filecount = True
+                renamed = True
             End If
         Next
 
         ' When nothing was renamed, the names, title and text boxes stay as they were.
-        If filecount = True Then
+        If renamed = True Then
             pModelName = tbNewModelName.Text
             Me.Text = "Woodstock Model [ " & pModelName & ".pri ]"
             tbCurrentModelName.Text = tbNewModelName.Text
@@ -746,7 +746,7 @@ Public Class Tools
         ssMainProgress.Value = 20
         System.Windows.Forms.Application.DoEvents()
         Dim sEdDirSpatialRltvPath As String = "\Spatial\shapefiles_2017v1_ecod"
-        Dim sEdDirSpatialTLB As Object = pModelDir & sEdDirSpatialRltvPath
+        Dim sEdDirSpatialTLB As String = pModelDir & sEdDirSpatialRltvPath
         Dim sEdDirSpatial As String = sEdDir & "\Spatial"
         edSpatialFileTransfer(uEd, sEdDirSpatial, sEdDirSpatialTLB, pbIncSpBaseLyrs)
 
@@ -1132,7 +1132,6 @@ Public Class Tools
     ''' {"SilvCost","9999","OSILVCOSTSFONOPHBYMU(CRNLICPHP)","OSILVCOSTSFONOPHBYMU(CRNUNLICE)"}.
     ''' </summary>
     Private Function edOptReformat_JoinOutMUs(ByVal iCategory As String, ByVal iWt As Integer, ByVal iMUs() As String, ByVal iOuts As String) As String()
-        Dim tmpAr() As String = Nothing
         Dim tmpStrList As String = Nothing
         tmpStrList = iCategory & "," & iWt.ToString.Trim
         For Each iOut In iOuts.Split(",")
@@ -1140,18 +1139,17 @@ Public Class Tools
                 tmpStrList &= "," & iOut & "(" & iMU & ")"
             Next
         Next
-        tmpAr = Split(tmpStrList, ",")
-        Return tmpAr
+        Return Split(tmpStrList, ",")
     End Function
 
     ''' <summary>
-    ''' Returns the rewritten .opt lines and, when BAndOne is set, also rewrites the .con file in
+    ''' Returns the rewritten .opt lines and, when bPeriodWeightedPenalties is set, also rewrites the .con file in
     ''' place. Without the report CSV the result is an empty array.
     ''' </summary>
     Private Function edOptReformat(ByVal optFileName As String, ByVal optRepFileName As String) As String()
         Dim allLns As New List(Of String)
 
-        Dim BAndOne As Boolean = True
+        Dim bPeriodWeightedPenalties As Boolean = True
         'True --> Constraints reformulated with period-weighted penalty constants (added to the con file)
         'False --> Constraints reformulated with the fixed weight of their category
 
@@ -1207,7 +1205,7 @@ Public Class Tools
                         Next
                         Dim cOptReportFrmtdCnst As String = ""
                         cOptReportFrmtdCnst &= "[c1]FOREACH XY IN(" & tmpStrX & ")" & vbCrLf
-                        If BAndOne Then
+                        If bPeriodWeightedPenalties Then
                             ' For HarvVol (weight 99999) and "OAHVVHBYMUSF(CRNLICPHP)" this yields
                             ' "OAHVVHBYMUSF(CRNLICPHP) = XY  XY.REC..XY.REC
                             ' _GOAL(OAHVVHBYMUSFCRNLICPHPXY.REC .COMMA #Penalty99999pXY.REC .COMMA
@@ -1236,7 +1234,7 @@ Public Class Tools
                 Next
             Next
 
-            If BAndOne Then
+            If bPeriodWeightedPenalties Then
                 Dim iconPthStr As String = IO.Path.ChangeExtension(optFileName, ".con")
                 Dim arConFle() As String = System.IO.File.ReadAllLines(iconPthStr)
                 Dim lnFleCon As New List(Of String)
@@ -1822,15 +1820,15 @@ Public Class Tools
 
         'List of unique stand adjusted yield codes collected from the .are file
         '-------------------------------------------------------------------------------------
-        Dim iStandAdjYldProcCodes As Object = New List(Of String)
+        Dim iStandAdjYldProcCodes As New List(Of String)
         '-------------------------------------------------------------------------------------
 
         'This loop will go through and process the files and rewrite them
-        For Each xxfleExt As String In {"are", "lan", "yld", "seq"}
+        For Each sFleExt As String In {"are", "lan", "yld", "seq"}
             '-------------------------------------------------------
-            Dim sEdFle As String = sEdDir & "\" & pModelName & "." & xxfleExt
-            Dim arEdFle As String = iEdScenDir & "\" & pModelName & "._" & xxfleExt
-            Dim jEdFle As String = jEdScenNewDir & "\" & pModelName & "._" & xxfleExt
+            Dim sEdFle As String = sEdDir & "\" & pModelName & "." & sFleExt
+            Dim arEdFle As String = iEdScenDir & "\" & pModelName & "._" & sFleExt
+            Dim jEdFle As String = jEdScenNewDir & "\" & pModelName & "._" & sFleExt
             '-------------------------------------------------------
             If System.IO.File.Exists(sEdFle) = True Then
                 System.IO.File.Copy(sEdFle, jEdFle)
@@ -1838,9 +1836,9 @@ Public Class Tools
                 ' edCreateScenarioOrigionalBaseResults already put one there, and File.Copy
                 ' without overwrite would throw on the second copy. That folder must also already
                 ' exist, which is why this runs after that step.
-                If xxfleExt <> "opt" And xxfleExt <> "seq" Then System.IO.File.Copy(sEdFle, arEdFle)
+                If sFleExt <> "opt" And sFleExt <> "seq" Then System.IO.File.Copy(sEdFle, arEdFle)
 
-                If xxfleExt = "are" Then
+                If sFleExt = "are" Then
                     'Replace theme 15 of area records with their stand adjusted yield code and collect the unique codes
                     Dim allLnsAre As New List(Of String)
 
@@ -1874,7 +1872,7 @@ Public Class Tools
                     System.IO.File.WriteAllLines(sEdFle, allLnsAre.ToArray)
                 End If
 
-                If xxfleExt = "lan" Then
+                If sFleExt = "lan" Then
                     'Re-Write theme 15 in the Ecodistrict LAN File with the stand adjusted yield codes
                     If iStandAdjYldProcCodes IsNot Nothing AndAlso iStandAdjYldProcCodes.Count > 0 Then
                         Dim allLnsLan As String() = System.IO.File.ReadAllLines(sEdFle)
@@ -1937,14 +1935,13 @@ Public Class Tools
                     End If
                 End If
 
-                If xxfleExt = "yld" Then
+                If sFleExt = "yld" Then
 
                     If iStandAdjYldProcCodes IsNot Nothing AndAlso iStandAdjYldProcCodes.Count > 0 Then
                         Dim allLns() As String = System.IO.File.ReadAllLines(sEdFle)
                         Dim allNewLns As New List(Of String)
                         For lnno As Integer = 0 To allLns.Length - 1
                             If allLns(lnno).Contains("_DLL(_VARIANT) #CLFMDLL getyld") Then
-                                Dim eAttruttrm As String = allLns(lnno).Trim.Split(",").Last.Trim.Replace(")", "")
                                 ' The attribute list is inserted before the last ")" of the
                                 ' original line, and only then is getyld renamed. For example,
                                 ' "... getyld,a,b)" becomes "...
@@ -1961,7 +1958,7 @@ Public Class Tools
                     End If
                 End If
 
-                If xxfleExt = "seq" Then
+                If sFleExt = "seq" Then
                     'Replace the seq file with an empty one
                     System.IO.File.WriteAllLines(sEdFle, {";Empty Seq File"})
                 End If
