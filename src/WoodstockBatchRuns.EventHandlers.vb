@@ -87,8 +87,8 @@ Partial Public Class WoodstockBatchRuns
                 ' them.
                 If cbWkPath.Items(i).ToString.Contains("64.exe") = False Then cbWkPath.Items(i) = cbWkPath.Items(i).ToString.Replace("32.exe", "64.exe")
             Next
-            _extendedIniSettings.ppPathToWoodstock = pWkPath
-            _extendedIniSettings.ppPathToWoodstock2015 = pWkPath
+            _editorIniSettings.ppPathToWoodstock = pWkPath
+            _editorIniSettings.ppPathToWoodstock2015 = pWkPath
             ' Everything before the first brace in the title is kept, and the braced part is
             ' replaced. For example, Batch Runs {old path} becomes Batch Runs {new path}.
             Me.Text = Me.Text.Split("{")(0) & "{" & pWkPath & "}"
@@ -97,8 +97,8 @@ Partial Public Class WoodstockBatchRuns
             For i = 0 To cbWkPath.Items.Count - 1
                 If cbWkPath.Items(i).ToString.Contains("32.exe") = False Then cbWkPath.Items(i) = cbWkPath.Items(i).ToString.Replace("64.exe", "32.exe")
             Next
-            _extendedIniSettings.ppPathToWoodstock = pWkPath
-            _extendedIniSettings.ppPathToWoodstock2015 = pWkPath
+            _editorIniSettings.ppPathToWoodstock = pWkPath
+            _editorIniSettings.ppPathToWoodstock2015 = pWkPath
             Me.Text = Me.Text.Split("{")(0) & "{" & pWkPath & "}"
         End If
     End Sub
@@ -410,10 +410,10 @@ Partial Public Class WoodstockBatchRuns
         If IO.File.Exists(cbWkPath.Text) Then
             pWkPath = cbWkPath.Text
             Me.Text = Me.Text.Split("{")(0) & "{" & pWkPath & "}"
-            _extendedIniSettings.ppPathToWoodstock = pWkPath
+            _editorIniSettings.ppPathToWoodstock = pWkPath
             ' The 2015 setting changes only when the new path contains 2015, unlike the 64-bit
             ' toggle, which always sets both entries.
-            If pWkPath.Contains("2015") Then _extendedIniSettings.ppPathToWoodstock2015 = pWkPath
+            If pWkPath.Contains("2015") Then _editorIniSettings.ppPathToWoodstock2015 = pWkPath
         Else
             pMsg.Show("Woodstock Excutable file [" & cbWkPath.Text & "] Could Not be Found!" & vbCrLf & vbCrLf & _
                       "Using Previously Enter File Path [" & pWkPath & "].", "DALDEVEL: Woodstock Batch Runs - Advanced Options", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -93,12 +93,12 @@ Partial Public Class WoodstockBatchRuns
         tbWkIniFilePath.Text = _iniSettings.ppGetWkIniPath
         tbMosekSolverPath.Text = _iniSettings.ppGetMosekPath
 
-        _extendedIniSettings = New WkeIniSettings(pWkPath)
-        If _extendedIniSettings.ppPathToWoodstock2015.Contains("64.exe") Then
+        _editorIniSettings = New WkeIniSettings(pWkPath)
+        If _editorIniSettings.ppPathToWoodstock2015.Contains("64.exe") Then
             ckWK64bitOn.Checked = True
         End If
 
-        tbWkeIniFilePath.Text = _extendedIniSettings.ppGetWkeIniPath
+        tbWkeIniFilePath.Text = _editorIniSettings.ppGetWkeIniPath
 
         With dgvMsk
             ' The thread value is 90% of the cores, truncated, so 8 cores gives "7" and 16 gives

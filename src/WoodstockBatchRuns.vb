@@ -64,7 +64,7 @@ Partial Public Class WoodstockBatchRuns
 
     Dim pWKPathList As List(Of String)
     Dim _iniSettings As WkIniSettings
-    Dim _extendedIniSettings As WkeIniSettings
+    Dim _editorIniSettings As WkeIniSettings
 
 
 End Class
