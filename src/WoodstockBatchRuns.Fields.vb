@@ -16,7 +16,7 @@ Partial Public Class WoodstockBatchRuns
     ''' </summary>
     Private pCores As Integer = Environment.ProcessorCount
     Private pRowIdx As Integer = 0
-    Private pOutputFileName As Object = "wscsv"
+    Private pOutputFileName As String = "wscsv"
     Private pCpuBelowNormal As Boolean = False
 
     Private gaThreadPool As New ArrayList()

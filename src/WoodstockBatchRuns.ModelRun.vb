@@ -718,7 +718,7 @@ Partial Public Class WoodstockBatchRuns
                 End If
             End If
 
-            ''clean mps files
+            'clean mps files
             If ckCleanMPS.Checked AndAlso Not bReportFailure Then
                 ' The solve step reads <model>.mps, so MPS files are kept when a build is done without
                 ' a solve.
