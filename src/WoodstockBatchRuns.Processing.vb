@@ -324,8 +324,6 @@ Partial Public Class WoodstockBatchRuns
                     If Not dgv.Rows(i).Cells("status").Value.ToString.Contains("Completed") And Not dgv.Rows(i).Cells("status").Value.ToString.Contains("Failed") Then
                         wkRuning = True
                         Exit For
-                    Else
-                        wkRuning = False
                     End If
                 End If
             Next
